@@ -86,5 +86,19 @@ Module FilePropertie
     ''' </summary>
     Private Const SEE_MASK_NOCLOSEPROCESS As Integer = &H40
 
+    ''' <summary>
+    ''' Opens the shell's "Properties" sheet of a file; an empty name does nothing.
+    ''' </summary>
+    Public Sub ShowPropertie(ByVal hwnd As IntPtr, ByVal file As String)
+        If file = "" Then Exit Sub
+        Dim info As New SHELLEXECUTEINFO
+        info.cbSize = Runtime.InteropServices.Marshal.SizeOf(info)
+        info.fMask = SEE_MASK_INVOKEIDLIST
+        info.hwnd = hwnd
+        info.lpVerb = "properties"
+        info.lpFile = file
+        ShellExecuteEx(info)
+    End Sub
+
 
 End Module

@@ -7,7 +7,6 @@ Imports System.Data
 Imports System.Windows.Forms
 Imports System.IO
 Imports System.Text
-Imports NPOI.SS
 Imports NPOI.SS.UserModel
 Imports System.Drawing.Color
 Public Class FaceCheck

@@ -144,7 +144,7 @@ Public Class FingerprintCheck
         Dim pFeatureData As IntPtr
 
         If length = 512 Or length = 1024 Then
-            pFeatureData = getptr(dataFinger)
+            pFeatureData = Scan.getptr(dataFinger)
             iret = FingerprintProcess.FP_ImageMatch(pRawData, pFeatureData, fSimilarity)  '开始对比指纹
             ' Int truncates, so 0.459 becomes 45 and fails, while 0.46 becomes 46 and passes.
             Dim score As Integer = Int(fSimilarity(0) * 100)   '获取指纹的相似度
@@ -159,7 +159,7 @@ Public Class FingerprintCheck
             Else
                 If length = 1024 Then
                     ' The second template starts 512 bytes after the first.
-                    pFeatureData = getptr(dataFinger) + 512
+                    pFeatureData = Scan.getptr(dataFinger) + 512
                     iret = FingerprintProcess.FP_ImageMatch(pRawData, pFeatureData, fSimilarity)  '开始对比指纹
                     score = Int(fSimilarity(0) * 100)   '获取指纹的相似度
                     If score > 45 Then

@@ -651,49 +651,53 @@ Partial Public Class Scan
                 RcDraw.Height = Math.Abs(RcDraw.Height)
             End If
 
-            ' Corner handles sit just outside the frame and edge handles are centred on it. For
-            ' RcDraw (10, 20, 30, 40) this gives top (23, 16), right (40, 38), bottom-left (6, 60)
-            ' and top-left (6, 16). Math.Round rounds half to even, so a width of 5 centres at 2.
-            top_rec.X = CInt(Math.Round(RcDraw.Width / 2)) - 2 + RcDraw.X
-            top_rec.Y = RcDraw.Y - 4
-            top_rec.Width = 4
-            top_rec.Height = 4
-
-            TopRight_rec.X = RcDraw.X + RcDraw.Width
-            TopRight_rec.Y = RcDraw.Y - 4
-            TopRight_rec.Width = 4
-            TopRight_rec.Height = 4
-
-            Right_rec.X = RcDraw.X + RcDraw.Width
-            Right_rec.Y = RcDraw.Y + CInt(Math.Round(RcDraw.Height / 2)) - 2
-            Right_rec.Width = 4
-            Right_rec.Height = 4
-
-            BottomRight_rec.X = RcDraw.X + RcDraw.Width
-            BottomRight_rec.Y = RcDraw.Y + RcDraw.Height
-            BottomRight_rec.Width = 4
-            BottomRight_rec.Height = 4
-
-            Bottom_rec.X = CInt(Math.Round(RcDraw.Width / 2)) - 2 + RcDraw.X
-            Bottom_rec.Y = RcDraw.Y + RcDraw.Height
-            Bottom_rec.Width = 4
-            Bottom_rec.Height = 4
-
-            BottomLeft_rec.X = RcDraw.X - 4
-            BottomLeft_rec.Y = RcDraw.Y + RcDraw.Height
-            BottomLeft_rec.Width = 4
-            BottomLeft_rec.Height = 4
-
-            Left_rec.X = RcDraw.X - 4
-            Left_rec.Y = RcDraw.Y + CInt(Math.Round(RcDraw.Height / 2)) - 2
-            Left_rec.Width = 4
-            Left_rec.Height = 4
-
-            TopLeft_rec.X = RcDraw.X - 4
-            TopLeft_rec.Y = RcDraw.Y - 4
-            TopLeft_rec.Width = 4
-            TopLeft_rec.Height = 4
+            设置裁边手柄()
         End If
+    End Sub
+
+    Private Sub 设置裁边手柄()
+        ' Corner handles sit just outside the frame and edge handles are centred on it. For
+        ' RcDraw (10, 20, 30, 40) this gives top (23, 16), right (40, 38), bottom-left (6, 60)
+        ' and top-left (6, 16). Math.Round rounds half to even, so a width of 5 centres at 2.
+        top_rec.X = CInt(Math.Round(RcDraw.Width / 2)) - 2 + RcDraw.X
+        top_rec.Y = RcDraw.Y - 4
+        top_rec.Width = 4
+        top_rec.Height = 4
+
+        TopRight_rec.X = RcDraw.X + RcDraw.Width
+        TopRight_rec.Y = RcDraw.Y - 4
+        TopRight_rec.Width = 4
+        TopRight_rec.Height = 4
+
+        Right_rec.X = RcDraw.X + RcDraw.Width
+        Right_rec.Y = RcDraw.Y + CInt(Math.Round(RcDraw.Height / 2)) - 2
+        Right_rec.Width = 4
+        Right_rec.Height = 4
+
+        BottomRight_rec.X = RcDraw.X + RcDraw.Width
+        BottomRight_rec.Y = RcDraw.Y + RcDraw.Height
+        BottomRight_rec.Width = 4
+        BottomRight_rec.Height = 4
+
+        Bottom_rec.X = CInt(Math.Round(RcDraw.Width / 2)) - 2 + RcDraw.X
+        Bottom_rec.Y = RcDraw.Y + RcDraw.Height
+        Bottom_rec.Width = 4
+        Bottom_rec.Height = 4
+
+        BottomLeft_rec.X = RcDraw.X - 4
+        BottomLeft_rec.Y = RcDraw.Y + RcDraw.Height
+        BottomLeft_rec.Width = 4
+        BottomLeft_rec.Height = 4
+
+        Left_rec.X = RcDraw.X - 4
+        Left_rec.Y = RcDraw.Y + CInt(Math.Round(RcDraw.Height / 2)) - 2
+        Left_rec.Width = 4
+        Left_rec.Height = 4
+
+        TopLeft_rec.X = RcDraw.X - 4
+        TopLeft_rec.Y = RcDraw.Y - 4
+        TopLeft_rec.Width = 4
+        TopLeft_rec.Height = 4
     End Sub
 
 #Region "输入密码加密PDF"

@@ -22,36 +22,15 @@ Partial Public Class Scan
     ''' Device IDs are 8-character strings separated by spaces. They are matched by substring
     ''' search, so duplicate entries have no effect.
     ''' </summary>
-    Private Const 主头所有PID As String = ("0c456366 0edc3080 63663370 1b171001 3c4da3e8 3c4da3e8 1b17033a 1b171000 1b170512 090c5640 3c4d1a2b 01456366 1b1710a3 3c4db3e8 0bda5880 1c4c0100 1b171502 00010001 0ac81110 0c456367 0c456368 0c456378 3c4d1a2b 0bda0230 00cc00bb 0bda5842 59860670 1bcf0b15 3c4db1f4 0c456369 0c456370  0c456371 0c456372 0c456373 3c4dc708 1bcf3288 3c4da708 3c4da514 0ac8c498 1e2f9785 32ec048b 0bda5881 1b1e0001 1b173600 1b173300 1b171300 1b176684 1b175500 1b175300 1b171800 1b175600 1b1e0001 0bda5883 2b166689 3c4dc960 0c456379 3c4da4b0 3c40a4b0 34fa0043 34fa0044 34fa0045 34fa0046 34fa004e 34fa0047 34fa0049 34fa004b 34fa004c 34fa004d 34fa004f 34fa0050 34fa0051 34fa0052 34fa0053 0c456374 0c456375 0c456376 0c456377 0c456378 0ac83370 32ec048a 32ec048b 0c450a10 2e5a0d22 3c4da898 3c4d0960 1b1e0103")
-    Private Const 所有PID As String = ("0c456366 1b176684 0edc3080 63663370 1b171001 3c4da3e8 3c4da3e8 1b170209 1b171000 1b176684 1b17033a 090c5640 1b170512 01456366 1b1710a3 3c4db3e8 0bda5880 1b176685 1c4c0100 1b171502 0c456340 00010001 0ac81110 2c7f3a50 0c456367 0c456368 3c4d1a2b 1e4e0109 0bda0230 00cc00bb 0bda5842 59860670 1bcf0b15 3c4db1f4 0c456369 0c456370 0c456371 0c456372 0c456373 3c4dc708 fb086868 1bcf3288 04f2b32c 3c4da708 1e4e012c 3c4da514 1e4e01f4 0ac8c498 1e4e0320 0c453399 1e2f9785 32ec048b 0bda5881 1b1e0001 1b173600 1b173300 1b171000 1b171300 1b176684 1b175500 1b175300 1b171800 1b175600 1b1e0001 0c456378 0bda5883 2b166689 3c4dc960 0c456379 3c4da4b0 3c4da4b0 3c40a4b0 34fa0043 34fa0044 34fa0045 34fa0046 34fa004e 34fa0047 34fa0049 34fa004b 34fa004c 34fa004d 34fa004f 34fa0050 34fa0051 34fa0052 34fa0053 1bcf3399 1e140109 34fa0048 34fa004a 0c456374 0c456375 0c456376 0c456377 0c456378 1b170219 0ac83370 32ec048a 32ec048b 0c450a10 2e5a0d22 0ac83420 3c4da898 3c4d0960 1b1e0103 39032420 39032421 39032422 39032423")
-    Private Const 人脸副头PID As String = ("1b170209 2c7f3a50 1b176685 0bda0230")
 
-    Private Const 高像素PID As String = ("0bda5880")
-    Private Const 一千两百万PID As String = ("0c456367 0c456368 0ac83370 33700ac8 1b1710a3")
-    Private Const 一千三百万PID As String = ("0c456373 0c456371 39032419 41646898 0c456369")
-    Private Const 一千七百万PID As String = ("39032421")
-    Private Const 一千八百万PID As String = ("39032422")
-    Private Const 两千二百万PID As String = ("0c456378 39032423")
-    Private Const PID2500 As String = ("0c456376 0c456377")
-    Private Const PID2600 As String = ("fb086868")
-    Private Const PID3000 As String = ("0c456379")
-    Private Const PID2400 As String = ("0ac83370 33700ac8")
 
-    Private Const 五百升八百PID As String = (" 39032419 41646898 0c456370 1e4e0320 1b170209 1b176685")
-    Private Const 五百升一千PID As String = ("54545454545454")
-    Private Const 五百升一千二PID As String = ("0c456374")
-    Private Const 五百升两千PID As String = ("0c456373 0c456375")
 
-    Private Const 一千三升两千PID As String = ("0bda5881")
 
-    Private Const 一千三升两千二PID As String = ("0bda5883 0bda5880")
 #End Region
 
 #Region "分辨率PID(新)"
 
-    Private Const PID_800to1200_sub As String = ("0c456367")
 
-    Private Const PID_200to500_sub As String = ("1b170219")
 
 #End Region
 
@@ -78,7 +57,6 @@ Partial Public Class Scan
 #Region "----------------------------------------- Declareanddll -----------------------------------------"
 
     '----------------------------------------- Declare and dll -----------------------------------------
-    Public Declare Function CAM_GetDevPID Lib "KHCAPDLLscan.dll" (ByVal id As Integer, ByVal path As Byte()) As Integer
 
 
 #End Region

@@ -435,7 +435,7 @@ Partial Public Class Scan
                 If bm_缓存 IsNot Nothing Then
                     bm_缓存.Dispose()
                 End If
-                bm_缓存 = New Bitmap(图片宽度 / 4, 图片高度 / 4)
+                bm_缓存 = New Bitmap(CInt(图片宽度 / 4), CInt(图片高度 / 4))
             End If
             ' Leaves at most one colour mode checked, in the order Color, then Gray, then Black.
             If ColorCheckBox.Checked Then

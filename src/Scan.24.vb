@@ -66,7 +66,7 @@ Partial Public Class Scan
     Private Delegate Function hgbenc_init(ByVal file As IntPtr, ByVal w As Integer, ByVal h As Integer, ByVal bitrate As Integer, ByVal fps As Integer, ByVal audioHZ As Integer, ByVal audioBPS As Integer, ByVal audioCHN As Integer, ByVal size() As Integer) As Integer
     Private Delegate Function hgbenc_video(ByVal buf As IntPtr, ByVal width As Integer, ByVal height As Integer, ByVal len As Integer, ByVal frameIndex As Integer) As Integer
     Private Delegate Sub hgbenc_deinit()
-    Private Delegate Sub initAudioWork()
+    Private Delegate Function initAudioWork() As Integer
 
     ''' <summary>
     ''' Main camera state, also a Structure. isJiuPian is written through Scan.myMainCam when the ID

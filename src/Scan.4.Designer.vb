@@ -10,7 +10,7 @@ Partial Class Scan
     Private isqudiseRDDll As Boolean = True
     Private width12or13 As Integer = 4000
     Private heigh12or13 As Integer = 3000
-    Private szFeaIDCard As Byte() = New Byte(8192) {}
+    Friend szFeaIDCard As Byte() = New Byte(8192) {}
     Private 是否加密 As Boolean = False
     Private dataFinger As Byte() = New Byte(1024) {}
     Private is1200 As Boolean = False
@@ -78,7 +78,7 @@ Partial Class Scan
     Private CcFocuCount As Integer = 0
     Private isSteady2 As Boolean = False
     Private SteadyCount2 As Integer = 0
-    Private isOpenMainCam As Boolean = False
+    Friend isOpenMainCam As Boolean = False
     Private isExistCam As Boolean = False
     Private allCamCount As Integer = 0
     Private mergeDire As Integer = 0
@@ -121,7 +121,7 @@ Partial Class Scan
     Private 临时文字 As String = ""
     Private 临时文字时间 As Integer = 0
     Private 绘图模式 As Integer = 0
-    Private isGetBmp As Boolean = False
+    Friend isGetBmp As Boolean = False
     Private isGetSecBmp As Boolean = False
     Private re As Integer() = New Integer(3) {}
     Private 翻转角度 As Integer = 0
@@ -132,14 +132,14 @@ Partial Class Scan
     Private point1_rec As Point = Nothing
     Private point2_rec As Point = Nothing
     Private isJoinTakePhoto As Boolean = False
-    Private isWiseShoot As Boolean = False
-    Private startWiseShoot As Boolean = False
+    Friend isWiseShoot As Boolean = False
+    Friend startWiseShoot As Boolean = False
     Private vsBuf As Byte() = New Byte(23970816) {}
     Private wisecount As Integer = 0
     Private xxxbuf As Integer() = New Integer(8) {}
     Private isljb As Boolean = False
-    Private xcValue As Integer = 10
-    Private RangeValue As Integer = 80
+    Friend xcValue As Integer = 10
+    Friend RangeValue As Integer = 80
     Private isSFZshoot As Boolean = False
     Private print_type As Integer = 3
     Private isCopy As Boolean = False

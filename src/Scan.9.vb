@@ -11,9 +11,6 @@ Imports NPOI.HSSF.Util
 Partial Public Class Scan
     Inherits System.Windows.Forms.Form
 
-    Public Declare Function jiupian5_sub Lib "JiuPianVB.dll" (ByVal buf As IntPtr, ByVal tmp_buf() As Byte, ByVal return_val() As Integer, ByVal img_w As Integer, ByVal img_h As Integer, ByVal ste As Integer, ByVal gate As Integer, ByVal gate1 As Integer, ByVal gate2 As Integer, ByVal gate3 As Integer) As Integer
-    Public Declare Function pdf_addPage Lib "PDFDLL.dll" (ByVal name() As Byte) As Integer
-    Public Declare Function pdf_init Lib "PDFDLL.dll" () As Integer
 
     ''' <summary>
     ''' buf holds five groups of four (x, y) corners, eight ints per group. num 1 to 5 selects a
@@ -126,7 +123,6 @@ Partial Public Class Scan
         bmp.UnlockBits(data)
         ibuf = buf
     End Sub
-    Public Declare Function QrCodeRead Lib "ReadBarCode.dll" (ByVal img_data() As Byte, ByVal ww As Int32, ByVal hh As Int32, ByVal data() As Byte) As Int32
     Private Function GetPalette() As System.Drawing.Imaging.ColorPalette
         ' An 8bpp indexed palette is filled with 256 grey levels, where entry i is (i, i, i).
         Dim bmp As New Bitmap(1, 1, Imaging.PixelFormat.Format8bppIndexed)
@@ -386,7 +382,6 @@ Partial Public Class Scan
         End If
     End Sub
 
-    Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hWnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
 
     Private Sub jiupian(ptr As IntPtr, w As Int32, h As Int32)
         Dim v As Int32

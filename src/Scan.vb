@@ -429,13 +429,13 @@ Partial Public Class Scan
     ''' full path is needed. If lpKeyName is Nothing, every key name of the section comes back
     ''' separated by null characters.
     ''' </summary>
-    Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+    Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpApplicationName As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpKeyName As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
     ''' <summary>
     ''' If lpKeyName is Nothing the whole section is deleted. If lpString is Nothing only that key
     ''' is deleted. The file is created if it does not exist.
     ''' </summary>
-    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Long
-    Public Declare Function getptr Lib "ToBlankWhite.dll" (ByVal status As Byte()) As Integer
+    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpApplicationName As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpKeyName As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpString As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpFileName As String) As Long
+    Public Declare Function getptr Lib "ToBlankWhite.dll" (ByVal status As Byte()) As IntPtr
     ''' <summary>
     ''' The tick count is milliseconds since boot and wraps after about 49.7 days. Read as a signed
     ''' Integer, it turns negative after about 24.8 days, so elapsed times should not rely on the
@@ -501,7 +501,7 @@ Partial Public Class Scan
     ''' <summary>
     ''' A return value above 32 means success. Values of 32 or below are error codes.
     ''' </summary>
-    Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hWnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
+    Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hWnd As Integer, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpOperation As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpFile As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpParameters As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
     Public Declare Function skRecogBarcodeImage Lib "BarcodeDll.dll" (ByVal imgptr As IntPtr, ByVal ww As Integer, ByVal hh As Integer, ByVal data() As Byte) As Integer
     Public Declare Function sopt_cap Lib "HGB_record.dll" () As Integer
     Public Declare Function start_cap Lib "HGB_record.dll" (ByVal audio_id As Integer, ByVal out_file() As Byte) As Integer

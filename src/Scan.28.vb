@@ -1,6 +1,6 @@
 Imports System.IO
 Imports System.Drawing.Imaging
-Partial Public Class RalretraScan
+Partial Public Class Scan
     Inherits System.Windows.Forms.Form
 
     ''' <summary>

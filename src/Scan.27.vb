@@ -1,4 +1,4 @@
-Partial Public Class RalretraScan
+Partial Public Class Scan
     Inherits System.Windows.Forms.Form
 
 #Region "变量和结构"

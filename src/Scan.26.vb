@@ -17,7 +17,7 @@ Imports System.Runtime.InteropServices
 Imports System.Math
 Imports System.Security.Cryptography
 Imports System.Threading.Timer
-Partial Public Class RalretraScan
+Partial Public Class Scan
     Inherits Form
 
     Private Sub ComboBox语言_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox语言.SelectedIndexChanged
@@ -516,7 +516,7 @@ Partial Public Class RalretraScan
             End If
             ' The frame is drawn at a quarter of the image size. The re values below scale it back
             ' up by 4.
-            bm_缓存 = New Bitmap(Math.Round(图片宽度 / 4), Math.Round(图片高度 / 4))
+            bm_缓存 = New Bitmap(CInt(Math.Round(图片宽度 / 4)), CInt(Math.Round(图片高度 / 4)))
             Using g1 As Graphics = Graphics.FromImage(bm_缓存)
                 ' Rotates the stored frame by a quarter turn inside the quarter-scale bitmap.
                 ' RcDraw is changed in place, so each call turns it again. Example with a width/4
@@ -587,7 +587,10 @@ Partial Public Class RalretraScan
     Private Sub 刷新手动裁边坐标()
 
         Thread.Sleep(300)
+        画裁边框()
+    End Sub
 
+    Private Sub 画裁边框()
 
         If bm_缓存 IsNot Nothing Then
             bm_缓存.Dispose()
@@ -600,7 +603,7 @@ Partial Public Class RalretraScan
         If bm_缓存 IsNot Nothing Then
             bm_缓存.Dispose()
         End If
-        bm_缓存 = New Bitmap(Math.Round(图片宽度 / 4), Math.Round(图片高度 / 4))
+        bm_缓存 = New Bitmap(CInt(Math.Round(图片宽度 / 4)), CInt(Math.Round(图片高度 / 4)))
         Using g1 As Graphics = Graphics.FromImage(bm_缓存)
 
             g1.DrawRectangle(DashedPenRed, RcDraw)
@@ -737,4 +740,337 @@ Partial Public Class RalretraScan
         End If
     End Sub
 #End Region
+    Public Sub CheckAndOpenSecCam()
+        Me.ComboBox副摄像头.Items.Clear()
+        Dim secCamCount As Integer = CAMAPI_CameraCount()
+        Dim master As Integer
+        Dim brg(7) As Byte
+        Dim brg2(2048) As Byte
+        Dim ctry As Integer
+        Dim maxwid As Integer, widindex As Integer
+        Dim Nam As String
+        Dim i As Integer
+        If (secCamCount <= 0) Then
+            Me.CheckBox打开副摄像头.Enabled = False
+            Exit Sub
+        Else
+            Me.CheckBox打开副摄像头.Enabled = True
+        End If
+
+
+        For i = 0 To secCamCount - 1
+            CAMAPI_CameraName(i, brg2, 2048)
+            Nam = ""
+            Nam = System.Text.Encoding.GetEncoding("gb2312").GetString(brg2)
+            Me.ComboBox副摄像头.Items.Add(Nam)
+        Next
+
+        ' Stays False while the lists are filled and selected. It is set True only after an open
+        ' attempt, so it remains False when the PID check fails.
+        Me.iscomboboxchang2 = False
+        ' With several cameras, the default is whichever of index 0 or 1 is not the main camera.
+        ' The loop below then prefers the first other camera that passes 只判断PID是否通过最初.
+        If secCamCount > 1 Then
+            If myMainCam.id <> 0 Then
+                Me.ComboBox副摄像头.SelectedIndex = 0
+                mySecCam.id = Me.ComboBox副摄像头.SelectedIndex
+            Else
+                Me.ComboBox副摄像头.SelectedIndex = 1
+                mySecCam.id = Me.ComboBox副摄像头.SelectedIndex
+            End If
+
+            For master = 0 To secCamCount - 1
+
+                If myMainCam.id <> master Then
+                    Dim isfindcam As Boolean = 只判断PID是否通过最初(master, 0)
+
+                    If isfindcam Then
+                        Me.ComboBox副摄像头.SelectedIndex = master
+                        mySecCam.id = Me.ComboBox副摄像头.SelectedIndex
+                        Exit For
+                    End If
+                End If
+            Next
+        ElseIf secCamCount = 1 Then
+            Me.ComboBox副摄像头.SelectedIndex = 0
+            mySecCam.id = Me.ComboBox副摄像头.SelectedIndex
+        End If
+        ' Falls back to index 0 if no selection was made.
+        If mySecCam.id < 0 Then
+            mySecCam.id = 0
+            Me.ComboBox副摄像头.SelectedIndex = 0
+        End If
+        mySecCam.supportMode = GetCamFormat(mySecCam.id)
+        Dim scale As Integer = 1
+        Select Case mySecCam.supportMode
+            Case 0
+                '未知
+            Case 1
+                mySecCam.videoMode = 1
+                scale = 1
+            Case 2
+                mySecCam.videoMode = 0
+                scale = 2
+            Case 3
+                mySecCam.videoMode = 1
+                scale = 1
+            Case 4
+                mySecCam.videoMode = 0
+                scale = 4
+            Case 5
+                mySecCam.videoMode = 1
+                scale = 1
+            Case 6
+                mySecCam.videoMode = 0
+                scale = 2
+            Case 7
+                mySecCam.videoMode = 1
+                scale = 1
+        End Select
+
+        sImgWidth = GetCamPixWidths(mySecCam.id, scale)
+        sImgHeight = GetCamPixHeights(mySecCam.id, scale)
+        If sImgWidth Is Nothing Then Exit Sub
+        Me.ComboBox副头分辨率.Items.Clear()
+        Dim ctemp As Integer
+        For ctemp = 0 To sImgWidth.Length - 1
+            ' Unlike changeSecCam, opening selects the widest resolution.
+            If maxwid < sImgWidth(ctemp) Then
+                widindex = ctemp
+                maxwid = sImgWidth(ctemp)
+            End If
+            Me.ComboBox副头分辨率.Items.Add(sImgWidth(ctemp) & "*" & sImgHeight(ctemp))
+        Next
+        mySecCam.width = sImgWidth(widindex)
+        mySecCam.height = sImgHeight(widindex)
+        Me.ComboBox副头分辨率.SelectedIndex = widindex
+        Dim isPidPass As Boolean = 判断PID是否通过(mySecCam.id)
+        ' The camera is opened only when the PID check passes. An exception from OpenCamera2 is
+        ' swallowed, leaving isOpenSecCam unchanged.
+        If isPidPass Then
+            Try
+                ctry = OpenCamera2(mySecCam.id, mySecCam.videoMode, mySecCam.width, mySecCam.height)
+
+                If ctry <> 0 Then
+                    iscomboboxchang2 = True
+                    Me.CheckBox打开副摄像头.Checked = False
+                    If Me.ComboBox语言.SelectedIndex = 0 Then
+                        MsgBox("打开副头失败")
+                    ElseIf Me.ComboBox语言.SelectedIndex = 1 Then
+                        MsgBox("打開副頭失敗")
+                    ElseIf Me.ComboBox语言.SelectedIndex = 2 Then
+                        MsgBox("Open the sub camera and fail")
+                    End If
+                    Exit Sub
+                Else
+                    isOpenSecCam = True
+                End If
+            Catch ex As Exception
+
+            End Try
+            iscomboboxchang2 = True
+        End If
+
+    End Sub
+
+    Private Sub CheckBoxDelBackCol_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    End Sub
+
+    Private Sub CheckBoxDir_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub CheckBoxFour_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxFour.CheckedChanged
+        ' Two and four are kept opposite. The handler re-entered by setting the other box stops
+        ' there, because that box already holds the written value.
+        If Me.CheckBoxFour.Checked = False Then
+            Me.mergeCount = 2
+            Me.CheckBoxTwo.Checked = True
+        Else
+            Me.mergeCount = 4
+            Me.CheckBoxTwo.Checked = False
+        End If
+    End Sub
+
+    Private Sub CheckBoxPDF加密_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxPDF加密.CheckedChanged
+
+        If (CheckBoxPDF加密.Checked = False) Then
+            Config.PdfEncrypt = 0
+        Else
+            Config.PdfEncrypt = 1
+        End If
+    End Sub
+
+    Private Sub CheckBoxQR_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxQR.CheckedChanged
+        If Me.CheckBoxQR.Checked = False Then
+            Config.isQrCheck = 0
+        Else
+            ' QR checking turns off image merging and ID-card mode.
+            Me.CheckBox图像合并.Checked = False
+            Me.CheckBox身份证.Checked = False
+            Config.isQrCheck = 1
+        End If
+    End Sub
+
+    Private Sub CheckBoxSound_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxSound.CheckedChanged
+
+        If Me.CheckBoxSound.Checked = False Then
+            Config.addSound = 0
+        Else
+            Config.addSound = 1
+        End If
+
+    End Sub
+
+    Private Sub CheckBoxTwo_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxTwo.CheckedChanged
+
+        If Me.CheckBoxTwo.Checked = False Then
+            Me.mergeCount = 4
+            Me.CheckBoxFour.Checked = True
+        Else
+            Me.mergeCount = 2
+            Me.CheckBoxFour.Checked = False
+        End If
+
+    End Sub
+
+    Private Sub CheckBox垂直_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox垂直.CheckedChanged
+
+        ' mergeDire is 0 for vertical and 1 for horizontal. The two boxes are always set opposite.
+        If Me.CheckBox垂直.Checked = False Then
+            Me.CheckBox水平.Checked = True
+            Me.mergeDire = 1
+        Else
+            Me.CheckBox水平.Checked = False
+            Me.mergeDire = 0
+        End If
+    End Sub
+
+    Private Sub CheckBox打开副摄像头_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox打开副摄像头.CheckedChanged
+        Dim cCount As Integer
+        Dim tmph As Double
+        Dim tmpw As Double
+        If Me.CheckBox打开副摄像头.Checked = False Then
+
+            Me.ComboBox副摄像头.Items.Clear()
+            Me.ComboBox副头分辨率.Items.Clear()
+            If Me.isOpenSecCam Then
+                Me.CloseCamera2()
+            End If
+            Me.isOpenSecCam = False
+            Me.Panel10.Visible = False
+        Else
+            cCount = CAMAPI_CameraCount()
+            ' A second camera needs at least two devices in total, so the box unchecks itself
+            ' otherwise.
+            If cCount <= 1 Then
+                Me.CheckBox打开副摄像头.Checked = False
+                Exit Sub
+            End If
+            Me.CheckAndOpenSecCam()
+
+            ' The saved panel position is used only when both coordinates are non-zero.
+            If (Config.secCamLeft = 0 Or Config.secCamTop = 0) Then
+                Me.Panel10.Top = Me.Panel11.Top
+                Me.Panel10.Left = Me.Panel11.Left
+            Else
+                Me.Panel10.Top = Config.secCamTop
+                Me.Panel10.Left = Config.secCamLeft
+            End If
+            ' The larger of the two main-camera-to-panel ratios is used, so the second preview
+            ' shares the main preview's scale. Example: a 3264x2448 main camera in an 800x600
+            ' panel gives 4.08, so a 640x480 second image becomes 157x118.
+            tmph = myMainCam.height / Me.Panel11.Height
+            tmpw = myMainCam.width / Me.Panel11.Width
+            If tmph < tmpw Then tmph = tmpw
+            Me.Panel10.Width = mySecCam.width / tmph
+            Me.Panel10.Height = mySecCam.height / tmph
+            Me.Panel10.Visible = True
+            Me.副头尺寸大小初始化()
+        End If
+
+    End Sub
+
+    Private Sub CheckBox打水印_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox打水印.CheckedChanged
+        '打水印''
+        If Me.CheckBox打水印.Checked = False Then
+            myMainCam.isWaterMark = False
+            Config.isAddMark = 0
+        Else
+            myMainCam.isWaterMark = True
+            Config.isAddMark = 1
+        End If
+
+    End Sub
+
+    Private Sub CheckBox多页PDF_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox多页PDF.CheckedChanged
+        Dim byteArr As Byte()
+        Dim path As String
+        If Not Me.CheckBox多页PDF.Checked Then
+            ' Pages are written out only if at least one was added. The path goes to pdf_save as
+            ' GB2312 bytes.
+            If thePdfCount > 0 Then
+                path = multiPDFpath
+                byteArr = Encoding.GetEncoding("gb2312").GetBytes(path)
+                pdf_save(byteArr)
+            End If
+            thePdfCount = 0
+            multiPDFCombine = False
+            If Me.ComboBox语言.SelectedIndex = 0 Then
+                Me.CheckBox多页PDF.Text = "开始多页PDF"
+            ElseIf Me.ComboBox语言.SelectedIndex = 1 Then
+                Me.CheckBox多页PDF.Text = "開始多頁PDF"
+            ElseIf Me.ComboBox语言.SelectedIndex = 2 Then
+                Me.CheckBox多页PDF.Text = "Start"
+            End If
+            Me.Label12.Text = thePdfCount
+            Me.Label12.Enabled = False
+            Me.PdfEncrypt(multiPDFpath)
+
+            If Not Me.CheckBox保留素材.Checked Then
+                Me.UpdateSuffix()
+            End If
+        Else
+            If CheckBoxPDFName.Checked Then
+                pdfNameStr = ""
+                ' During burst or timed shooting no dialog is shown, and the name left in
+                ' InputFileName from before is reused.
+                If Not WiseShoot.Visible And Not TimingShot.Visible Then
+                    InputFileName.ShowDialog()
+                End If
+                pdfNameStr = InputFileName.FileNameStr
+                If pdfNameStr = "" Then
+                    ' An empty name cancels the start. Unchecking re-enters this handler and runs
+                    ' the stop branch.
+                    Me.CheckBox多页PDF.Checked = False
+                    Exit Sub
+                End If
+            End If
+
+            multiPDFCombine = True
+            If Me.ComboBox语言.SelectedIndex = 0 Then
+                Me.CheckBox多页PDF.Text = "停止多页PDF"
+            ElseIf Me.ComboBox语言.SelectedIndex = 1 Then
+                Me.CheckBox多页PDF.Text = "停止多頁PDF"
+            ElseIf Me.ComboBox语言.SelectedIndex = 2 Then
+                Me.CheckBox多页PDF.Text = "Stop"
+            End If
+            Me.Label12.Enabled = True
+            ' Multi-page PDF and image merging exclude each other.
+            If Me.CheckBox图像合并.Checked Then
+                Me.CheckBox图像合并.Checked = False
+            End If
+        End If
+
+    End Sub
+
+    Private Sub CheckBox水平_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox水平.CheckedChanged
+        If Me.CheckBox水平.Checked = False Then
+            Me.CheckBox垂直.Checked = True
+            Me.mergeDire = 0
+        Else
+            Me.CheckBox垂直.Checked = False
+            Me.mergeDire = 1
+        End If
+    End Sub
 End Class
