@@ -1,0 +1,17 @@
+<Collection("App")>
+Public Class PhotoTests
+    <Fact>
+    Public Sub PhotoButtonSavesTheFrameAsJpg()
+        Start()
+        Assert.True(WaitFor(Function() Main.xxptr <> IntPtr.Zero), "no frame")
+        Dim folder As String = OnUi(Function() Main.TextBox文件目录.Text)
+        Dim before As Integer = OnUi(Function() Main.ListView1.Items.Count)
+        OnUi(Sub() Main.Button主头拍照.PerformClick())
+        Assert.True(WaitFor(Function() Main.ListView1.Items.Count > before), "no thumbnail added")
+        Dim saved = Directory.GetFiles(folder.Replace("\", "/"), "*.jpg")
+        Assert.NotEmpty(saved)
+        Using img = Image.FromFile(saved(0))
+            Assert.Equal(2592, img.Width)
+        End Using
+    End Sub
+End Class
