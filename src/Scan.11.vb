@@ -301,13 +301,9 @@ Partial Public Class Scan
 
                 Dim str As Object = (subkey.GetValue("savepath"))
                 Dim str1 As String
-                Dim f As Integer
-                ' This takes the text up to the first backslash, for example "D:\" from
-                ' "D:\Scans", and compares it with GetLogicalDrives entries of the same form. With
-                ' no backslash, f = -1 gives "", which matches no drive.
-                f = str.ToString.IndexOf("\")
-
-                Dim x = str.ToString.Substring(0, f + 1)
+                ' This takes the root of the path, for example "D:\" from "D:\Scans" (or "/" on
+                ' Linux), and compares it with GetLogicalDrives entries of the same form.
+                Dim x = Path.GetPathRoot(str.ToString)
                 Dim flag As Boolean = False
                 Dim drives As String() = Directory.GetLogicalDrives()
                 For i As Integer = 0 To drives.Length - 1

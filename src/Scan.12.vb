@@ -73,6 +73,7 @@ Partial Public Class Scan
 
         WritePrivateProfileString("SET", "isQrCheck", Config.isQrCheck, strIniFile)
 
+        Config.PrintType = print_type
         WritePrivateProfileString("SET", "PrintType", Config.PrintType, strIniFile)
 
         WritePrivateProfileString("SET", "isAddMark", Config.isAddMark, strIniFile)

@@ -559,19 +559,19 @@ Partial Public Class Scan
 
             str = ""
             str = LSet(str, 256)
-            If GetPrivateProfileString("SET", "isDelBackCol", "", str, Len(str), CurrentFileDir) Then
+            If GetPrivateProfileString("SET", "DelBackCol", "", str, Len(str), CurrentFileDir) Then
                 substr = Microsoft.VisualBasic.Left$(str, InStr(str, " ") - 1)
-                ' Only the exact texts "True" and "False" change isDelBackCol. Any other stored
-                ' text leaves its previous value untouched.
-                If substr = "True" Then
+                ' Only the texts "True" and "False" (followed by the NUL the API leaves) change
+                ' isDelBackCol. Any other stored text leaves its previous value untouched.
+                If InStr(substr, "True") Then
                     Config.isDelBackCol = True
                 End If
-                If substr = "False" Then
+                If InStr(substr, "False") Then
                     Config.isDelBackCol = False
                 End If
             Else
                 Config.isDelBackCol = False
-                WritePrivateProfileString("SET", "isDelBackCol", Config.isDelBackCol, CurrentFileDir)
+                WritePrivateProfileString("SET", "DelBackCol", Config.isDelBackCol, CurrentFileDir)
             End If
 
             str = ""
