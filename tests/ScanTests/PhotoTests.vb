@@ -6,7 +6,10 @@ Public Class PhotoTests
         Assert.True(WaitFor(Function() Main.xxptr <> IntPtr.Zero), "no frame")
         Dim folder As String = OnUi(Function() Main.TextBox文件目录.Text)
         Dim before As Integer = OnUi(Function() Main.ListView1.Items.Count)
-        OnUi(Sub() Main.Button主头拍照.PerformClick())
+        OnUi(Sub()
+                 Main.ComboBox文件类型.SelectedIndex = 1
+                 Main.Button主头拍照.PerformClick()
+             End Sub)
         Assert.True(WaitFor(Function() Main.ListView1.Items.Count > before), "no thumbnail added")
         Dim saved = Directory.GetFiles(folder.Replace("\", "/"), "*.jpg")
         Assert.NotEmpty(saved)

@@ -14,6 +14,7 @@ Public Class SettingsTests
                                     Return {second.ComboBox文件类型.SelectedIndex, If(second.RadioButton缩放.Checked, 1, 0)}
                                 End Using
                             End Function)
+        OnUi(Sub() Main.ComboBox文件类型.SelectedIndex = 1)
         Assert.Equal({4, 1}, restored)
     End Sub
 End Class
