@@ -461,7 +461,6 @@ Partial Public Class Scan
     ''' </summary>
     Public Sub SaveConfig()
         Config.文件格式Index = ComboBox文件类型.SelectedIndex
-        Config.颜色格式Index = 0
         Config.水印内容 = mWaterMark.水印内容
         Config.字体Index = mWaterMark.字体Index
         Config.全屏水印 = mWaterMark.全屏水印

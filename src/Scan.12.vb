@@ -98,8 +98,8 @@ Partial Public Class Scan
         WritePrivateProfileString("SET", "NameType", Config.命名方式, strIniFile)
 
 
-        If Config.命名规则 = "" Then Config.命名规则 = "NULL"
         Config.命名规则 = TextBox命名.Text
+        If Config.命名规则 = "" Then Config.命名规则 = "NULL"
         WritePrivateProfileString("SET", "NameRule", Config.命名规则, strIniFile)
 
 

@@ -318,8 +318,8 @@ Partial Public Class Scan
                 Dim tmpCX As String
                 Dim tmpVX As String
                 nPosi2 = tmpMax.LastIndexOf("*")
-                tmpCX = tmpMax.Substring(0, nPosi)
-                tmpVX = tmpMax.Substring(nPosi + 1, tmpMax.Length - nPosi - 1)
+                tmpCX = tmpMax.Substring(0, nPosi2)
+                tmpVX = tmpMax.Substring(nPosi2 + 1, tmpMax.Length - nPosi2 - 1)
                 If (Val(tmpCur) = Val(tmpCX)) And (Val(tmpQX) = Val(tmpVX)) Then
                     ComboBox主头分辨率.SelectedIndex = i
                     tmpvals = True

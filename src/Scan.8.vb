@@ -453,8 +453,9 @@ Partial Public Class Scan
                 Config.命名规则 = substr
                 ' An empty naming prefix cannot be stored as an empty value, because an empty
                 ' value reads back as a missing key and would be replaced by "IMG". The literal
-                ' text "NULL" in the file therefore stands for an empty prefix.
-                If Config.命名规则 = "NULL" Then Config.命名规则 = "" ''就是[命名规则]一定不等于EMPTY
+                ' text "NULL" in the file (read with the NUL the API leaves after it) therefore stands
+                ' for an empty prefix.
+                If Config.命名规则.TrimEnd(vbNullChar) = "NULL" Then Config.命名规则 = "" ''就是[命名规则]一定不等于EMPTY
             Else
                 Config.命名规则 = "IMG"
                 WritePrivateProfileString("SET", "NameRule", Config.命名规则, CurrentFileDir)
