@@ -24,6 +24,8 @@ Public Class DllInvoke
     Public Sub FreeLibraryDll()
 
         FreeLibrary(hLib)
+        ' Finalize frees it again: a handle freed once is not freed twice.
+        hLib = IntPtr.Zero
     End Sub
     Protected Overrides Sub Finalize()
         FreeLibrary(hLib)

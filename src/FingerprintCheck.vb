@@ -82,8 +82,8 @@ Public Class FingerprintCheck
 
             If iret = 1 Then
                 Dim br As BinaryReader
-                ' FileMode.Open throws when FP.dat is absent.
-                Dim fs As FileStream = New FileStream(Application.StartupPath & "\FP.dat", FileMode.Open)
+                ' An absent FP.dat reads as empty: no fingerprint on the card.
+                Dim fs As FileStream = New FileStream(Application.StartupPath & "\FP.dat", FileMode.OpenOrCreate)
                 ' The encoding has no effect on ReadBytes.
                 br = New BinaryReader(fs, System.Text.Encoding.Unicode)
                 ReDim dataFinger(1024)
@@ -102,10 +102,9 @@ Public Class FingerprintCheck
                     workthread1.Start()
                 Else
                     MsgBox("该身份证没有录入指纹")
+                    ' This is the polling thread: it goes on polling.
                     isWork = True
                     isWorkFinger = False
-                    workthread = New Thread(AddressOf StartThread)
-                    workthread.Start()
                     Me.Invoke(New ThreadRefreshGif(AddressOf RefreshGif), 0, False)
                 End If
             End If
@@ -215,8 +214,8 @@ Public Class FingerprintCheck
         If isICBmp = True Then
             Dim bname(128) As Byte
             IDCardProcess.getName(bname, 128)
-            ' Decoded with the system default code page.
-            Dim name As String = System.Text.Encoding.Default.GetString(bname)
+            ' Decoded with the system default code page, up to the NUL that ends the name.
+            Dim name As String = System.Text.Encoding.Default.GetString(bname).TrimEnd(ChrW(0))
             Label2.Text = name
 
             Dim bmp As System.Drawing.Bitmap = New System.Drawing.Bitmap(Application.StartupPath & "\zp.bmp")

@@ -20,11 +20,15 @@ Imports Microsoft.Win32
 Partial Public Class Scan
     Inherits System.Windows.Forms.Form
 
+    Private 打印页 As Integer
+
     ''' <summary>
     ''' print_type 1 fits the image inside the page, keeping its aspect ratio and never enlarging
     ''' it. Type 2 stretches it to fill the page. Type 3 prints at physical size taken from the
     ''' image DPI. The file at printpath is used once when isCopytoprint is set; otherwise each
-    ''' selected list item is drawn.
+    ''' selected list item is drawn on a page of its own. The whole image is drawn into DestRect
+    ''' with DrawImage(image, rectangle): libgdiplus draws the form with a source rectangle and
+    ''' unit 100/72 too large on a printer page.
     ''' </summary>
     Public Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Dim PageH, PageW As Integer
@@ -39,6 +43,9 @@ Partial Public Class Scan
             ' A Bitmap built from a path keeps the file locked until Dispose. Each branch below
             ' disposes it.
             bm = New Bitmap(printpath)
+            ' libgdiplus writes no DPI into a JPEG and reads 0 from one without it: the DPI photos
+            ' are saved with stands in, so that 1:1 printing has a size.
+            If bm.HorizontalResolution = 0 Then bm.SetResolution(Config.XDPI, Config.YDPI)
 
             Dim w = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Width
             Dim h = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Height
@@ -76,12 +83,12 @@ Partial Public Class Scan
                 DestY = (PageH - DestH) / 2
                 DestX = (PageW - DestW) / 2
                 DestRect = New Rectangle(DestX, DestY, DestW, DestH)
-                e.Graphics.DrawImage(bm, DestRect, 0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel)
+                e.Graphics.DrawImage(bm, DestRect)
                 bm.Dispose()
             ElseIf print_type = 2 Then
                 ' Stretching ignores the aspect ratio.
                 DestRect = New Rectangle(0, 0, PageW, PageH)
-                e.Graphics.DrawImage(bm, DestRect, 0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel)
+                e.Graphics.DrawImage(bm, DestRect)
                 bm.Dispose()
             ElseIf print_type = 3 Then
                 Dim flag1, flag2 As Boolean
@@ -116,16 +123,18 @@ Partial Public Class Scan
                 DestX = (PageW - bmp.Width) / 2
                 gg = e.Graphics
                 DestRect = New Rectangle(DestX, DestY, bmp.Width, bmp.Height)
-                gg.DrawImage(bmp, DestRect, 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel)
+                gg.DrawImage(bmp, DestRect)
                 bm.Dispose()
                 bmp.Dispose()
             End If
 
         ElseIf ListView1.SelectedItems.Count > 0 Then
-            For Each lvi As ListViewItem In ListView1.SelectedItems
+            ' 打印页 counts the pages of the current job and is back to 0 after its last page.
+            Dim lvi As ListViewItem = ListView1.SelectedItems(打印页)
                 Dim bm As Bitmap
                 ' The item's Name holds the image file path.
                 bm = New Bitmap(lvi.Name)
+                If bm.HorizontalResolution = 0 Then bm.SetResolution(Config.XDPI, Config.YDPI)
 
                 Dim w = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Width
                 Dim h = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Height
@@ -157,11 +166,11 @@ Partial Public Class Scan
                     DestY = (PageH - PageHG) / 2
                     DestX = (PageW - PageWD) / 2
                     DestRect = New Rectangle(DestX, DestY, PageWD, PageHG)
-                    e.Graphics.DrawImage(bm, DestRect, 0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel)
+                    e.Graphics.DrawImage(bm, DestRect)
                     bm.Dispose()
                 ElseIf print_type = 2 Then
                     DestRect = New Rectangle(0, 0, PageW, PageH)
-                    e.Graphics.DrawImage(bm, DestRect, 0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel)
+                    e.Graphics.DrawImage(bm, DestRect)
                     bm.Dispose()
                 ElseIf print_type = 3 Then
                     Dim flag1, flag2 As Boolean
@@ -188,11 +197,13 @@ Partial Public Class Scan
                     DestX = (PageW - bmp.Width) / 2
                     gg = e.Graphics
                     DestRect = New Rectangle(DestX, DestY, bmp.Width, bmp.Height)
-                    gg.DrawImage(bmp, DestRect, 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel)
+                    gg.DrawImage(bmp, DestRect)
                     bm.Dispose()
                     bmp.Dispose()
                 End If
-            Next
+            打印页 = 打印页 + 1
+            e.HasMorePages = 打印页 < ListView1.SelectedItems.Count
+            If Not e.HasMorePages Then 打印页 = 0
         End If
     End Sub
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
@@ -339,9 +350,10 @@ Partial Public Class Scan
         Dim pich As Integer
         ' The start offset is half the overflow of the image over the panel. A 2000-wide image in
         ' an 800-wide panel gives 600; the offset is negative when the image is smaller. Dividing
-        ' by the zoom factor has no effect at 100%.
-        picw = ImgWidth * 放大倍数 / 100
-        pich = ImgHeight * 放大倍数 / 100
+        ' by the zoom factor has no effect at 100%. Width and height are those shown, swapped for
+        ' RoateCount 1 and 3.
+        picw = If(RoateCount = 1 Or RoateCount = 3, ImgHeight, ImgWidth) * 放大倍数 / 100
+        pich = If(RoateCount = 1 Or RoateCount = 3, ImgWidth, ImgHeight) * 放大倍数 / 100
         临时文字 = CStr(100) & "%"
         临时文字时间 = GetTickCount()
 
@@ -577,7 +589,7 @@ Partial Public Class Scan
             End If
             CheckNameRule()
             If isWiseShoot = False Then
-                If JoinInMainCam = 1 And isOpenSecCam Then
+                If JoinInMainCam <> 0 And isOpenSecCam Then
                     isJoinTakePhoto = True
                 End If
                 isGetBmp = True

@@ -676,7 +676,10 @@ Partial Public Class Scan
 
             End If
 
-            If CheckBox与主画合并.Checked = True Then
+            ' A join waits for the secondary frame, so it is asked for only while that camera is open.
+            If Not isOpenSecCam Then
+                isJoinTakePhoto = False
+            ElseIf CheckBox与主画合并.Checked = True Then
                 isJoinTakePhoto = True
             ElseIf CheckBox上下合并.Checked = True Then
                 isJoinTakePhoto = True

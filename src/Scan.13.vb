@@ -57,11 +57,11 @@ Partial Public Class Scan
 
             ElseIf ComboBox语言.SelectedIndex = 6 Then
 
-                CheckBox多页PDF.Text = "Completo"
+                ImagesJoin.Label1.Text = "Completo"
 
             ElseIf ComboBox语言.SelectedIndex = 7 Then
 
-                CheckBox多页PDF.Text = "Complete"
+                ImagesJoin.Label1.Text = "Complete"
 
 
             End If
@@ -98,11 +98,11 @@ Partial Public Class Scan
 
             ElseIf ComboBox语言.SelectedIndex = 6 Then
 
-                CheckBox多页PDF.Text = "Completo"
+                ShenFenZheng.Label身份证.Text = "Completo"
 
             ElseIf ComboBox语言.SelectedIndex = 7 Then
 
-                CheckBox多页PDF.Text = "Complete"
+                ShenFenZheng.Label身份证.Text = "Complete"
 
 
             End If
@@ -139,7 +139,11 @@ Partial Public Class Scan
                         ' isljb latches after a shot, so no further shot is taken until a
                         ' CompareBuf result goes negative and clears it.
                         If isljb = False Then
-                            If CheckBox与主画合并.Checked = True Then
+                            ' A join waits for the secondary frame, so it is asked for only
+                            ' while that camera is open.
+                            If Not isOpenSecCam Then
+                                isJoinTakePhoto = False
+                            ElseIf CheckBox与主画合并.Checked = True Then
                                 ' The first checked join box wins, in the order main picture,
                                 ' top-bottom, left-right.
                                 isJoinTakePhoto = True
@@ -181,10 +185,10 @@ Partial Public Class Scan
 
                             ElseIf ComboBox语言.SelectedIndex = 6 Then
 
-                                CheckBox多页PDF.Text = "Prego, continui..."
+                                WiseShoot.Label3.Text = "Prego, continui..."
                             ElseIf ComboBox语言.SelectedIndex = 7 Then
 
-                                CheckBox多页PDF.Text = "Por favor, continúe..."
+                                WiseShoot.Label3.Text = "Por favor, continúe..."
 
                             End If
 
@@ -230,9 +234,9 @@ Partial Public Class Scan
                     bm_缓存.Dispose()
                 End If
 
-                bm_缓存 = New Bitmap(Panel11.Width, Panel11.Height)
-                ' Entering crop mode resets the selection to a 1x1 rectangle at the origin, and
-                ' the buffer matches Panel11.
+                bm_缓存 = New Bitmap(CInt(Math.Round(图片宽度 / 4)), CInt(Math.Round(图片高度 / 4)))
+                ' Entering crop mode resets the selection to a 1x1 rectangle at the origin; the
+                ' buffer is a quarter of the image, as everywhere else.
                 point1_rec.X = 0
                 point1_rec.Y = 0
                 point2_rec.X = 1
@@ -442,10 +446,10 @@ Partial Public Class Scan
 
                 ElseIf ComboBox语言.SelectedIndex = 6 Then
 
-                    CheckBox多页PDF.Text = "La stampa file PDF non è supportata temporaneamente"
+                    MsgBox("La stampa file PDF non è supportata temporaneamente")
                 ElseIf ComboBox语言.SelectedIndex = 7 Then
 
-                    CheckBox多页PDF.Text = "Impresión de archivos PDF no soportada temporalmente"
+                    MsgBox("Impresión de archivos PDF no soportada temporalmente")
 
 
                 End If
@@ -489,11 +493,11 @@ Partial Public Class Scan
 
                 ElseIf ComboBox语言.SelectedIndex = 6 Then
 
-                    CheckBox多页PDF.Text = "Anteprima di stampa file PDF non è supportata temporaneamente "
+                    MsgBox("Anteprima di stampa file PDF non è supportata temporaneamente ")
 
                 ElseIf ComboBox语言.SelectedIndex = 7 Then
 
-                    CheckBox多页PDF.Text = "Previsualización de impresión de archivos PDF no soportada temporalmente"
+                    MsgBox("Previsualización de impresión de archivos PDF no soportada temporalmente")
 
 
                 End If
@@ -502,13 +506,17 @@ Partial Public Class Scan
         Next
 
         PrintPreviewDialog1.Document = PrintDocument1
-        AddHandler PrintDocument1.PrintPage, AddressOf Me.PrintDocument1_PrintPage
         ' Zoom 1 shows the preview at 100%.
         PrintPreviewDialog1.PrintPreviewControl.Zoom = 1
         PrintPreviewDialog1.WindowState = FormWindowState.Normal
+        ' Mono's preview leaves its own print controller on the document: the one before it is put
+        ' back, so that printing goes to the printer.
+        Dim pc As Printing.PrintController = PrintDocument1.PrintController
         If PrintPreviewDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+            PrintDocument1.PrintController = pc
             PrintDocument1.Print()
         End If
+        PrintDocument1.PrintController = pc
     End Sub
 
     Private Sub ToolStripMenuItem全选_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem全选.Click
@@ -684,11 +692,11 @@ Partial Public Class Scan
 
             ElseIf ComboBox语言.SelectedIndex = 6 Then
 
-                CheckBox多页PDF.Text = "Si prega di fermare PDF "
+                MsgBox("Si prega di fermare PDF ")
 
             ElseIf ComboBox语言.SelectedIndex = 7 Then
 
-                CheckBox多页PDF.Text = "Por favor, detenga PDF"
+                MsgBox("Por favor, detenga PDF")
 
 
             End If

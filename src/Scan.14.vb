@@ -107,9 +107,9 @@ Partial Public Class Scan
         ElseIf ComboBox语言.SelectedIndex = 5 Then
             MsgBox("Verschmelzung abgeschlossen!Lage der Datei: " & newName)
         ElseIf ComboBox语言.SelectedIndex = 6 Then
-            CheckBox多页PDF.Text = "Posizione del file: "
+            MsgBox("Posizione del file: " & newName)
         ElseIf ComboBox语言.SelectedIndex = 7 Then
-            CheckBox多页PDF.Text = "Ubicación del archivo:"
+            MsgBox("Ubicación del archivo:" & newName)
         End If
     End Sub
 
@@ -187,34 +187,33 @@ Partial Public Class Scan
         ElseIf ComboBox语言.SelectedIndex = 5 Then
             MsgBox("Verschmelzung abgeschlossen!Lage der Datei: " & newName)
         ElseIf ComboBox语言.SelectedIndex = 6 Then
-            CheckBox多页PDF.Text = "Posizione del file: "
+            MsgBox("Posizione del file: " & newName)
         ElseIf ComboBox语言.SelectedIndex = 7 Then
-            CheckBox多页PDF.Text = "Ubicación del archivo:"
+            MsgBox("Ubicación del archivo:" & newName)
         End If
     End Sub
 
     Private Sub 复制ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles 复制ToolStripMenuItem.Click
         Dim Item1 As ListViewItem
         If ListView1.SelectedItems.Count < 1 Then Exit Sub
-        ' The clipboard is cleared first. Each item is then offered as "FileNameW" holding a
-        ' one-element string array with the item's Name, which is the saved file path.
+        ' The clipboard is cleared first. The items are then offered together as "FileNameW"
+        ' holding a string array with each item's Name, which is the saved file path.
         Clipboard.SetDataObject(System.DBNull.Value) '清空剪切板
+        Dim strAryData As Array
+        strAryData = Array.CreateInstance(System.Type.GetType("System.String"), ListView1.SelectedItems.Count) ' 字符串类型
         For Each Item1 In ListView1.SelectedItems
-            Dim strAryData As Array
-            strAryData = Array.CreateInstance(System.Type.GetType("System.String"), 1) ' 字符串类型
-            strAryData.SetValue(Item1.Name, 0)    ' 第一个)
-            Clipboard.SetDataObject( _
-               New DataObject("FileNameW", strAryData), True)
+            strAryData.SetValue(Item1.Name, ListView1.SelectedItems.IndexOf(Item1))
         Next
+        Clipboard.SetDataObject( _
+           New DataObject("FileNameW", strAryData), True)
     End Sub
 
 
     '副头处理函数处理
     Private Sub 副头处理(ByVal imgptr As IntPtr, ByVal size As Integer)
-        ' goflag2 stays False while a frame is being handled. It is set back to True only on the
-        ' null-pointer exit and at the end; the early exit while Timer3切换 runs leaves it False.
+        ' goflag2 stays False while a frame is being handled and is set back to True on every exit.
         goflag2 = False
-        If Timer3切换.Enabled = True Then Exit Sub
+        If Timer3切换.Enabled = True Then goflag2 = True : Exit Sub
         Dim bit1bufptr As IntPtr = imgptr
         Dim bmp1 As System.Drawing.Bitmap
         bmp1 = Nothing
@@ -222,25 +221,26 @@ Partial Public Class Scan
             goflag2 = True
             Exit Sub
         End If
-        ' This bitmap wraps the camera buffer without copying it, so it is only valid while imgptr
-        ' is, and it is disposed at the end of this call. The stride is 3 * width with no row
-        ' padding; a width of 1280 gives 3840 bytes per row.
-        bmp1 = New System.Drawing.Bitmap(mySecCam.width, mySecCam.height, 3 * mySecCam.width, PixelFormat.Format24bppRgb, bit1bufptr)
+        ' The frame (stride 3 * width, no row padding) is copied into secBuf and into a bitmap of
+        ' its own, which is disposed at the end of this call.
+        getbuf(secBuf, bit1bufptr, mySecCam.width, mySecCam.height)
+        bmp1 = 帧位图(secBuf, mySecCam.width, mySecCam.height)
         ' isJoinTakePhoto is a one-shot request. The frame is converted once, the request flag is
         ' cleared and isGetBmp tells the consumer that secIMG is ready.
         If isJoinTakePhoto Then
             getbuf(secBuf, bit1bufptr, mySecCam.width, mySecCam.height)
             '转换为黑白图片
+            ' The grey and black-and-white images are cloned, since the next frame overwrites secBuf.
             If (Config.颜色格式Index = 1) Then
                 toGray8Bit(secBuf, mySecCam.width, mySecCam.height)
-                secIMG = New Bitmap(mySecCam.width, mySecCam.height, mySecCam.width, PixelFormat.Format8bppIndexed, getptr(secBuf))
+                secIMG = New Bitmap(mySecCam.width, mySecCam.height, mySecCam.width, PixelFormat.Format8bppIndexed, getptr(secBuf)).Clone()
                 secIMG.Palette = GetPalette()
             ElseIf (Config.颜色格式Index = 2) Then
                 toGray8Bit(secBuf, mySecCam.width, mySecCam.height)
                 Dim value1 As Integer = _
                   otsu(secBuf, mySecCam.width, mySecCam.height, 0, 0, mySecCam.width, mySecCam.height)
                 toBlackWhite8Bit(secBuf, mySecCam.width, mySecCam.height, value1)
-                secIMG = New Bitmap(mySecCam.width, mySecCam.height, mySecCam.width, PixelFormat.Format8bppIndexed, getptr(secBuf))
+                secIMG = New Bitmap(mySecCam.width, mySecCam.height, mySecCam.width, PixelFormat.Format8bppIndexed, getptr(secBuf)).Clone()
                 secIMG.Palette = GetPalette()
             Else
                 ' In color mode the frame is drawn into a bitmap of its own, so secIMG outlives
@@ -296,7 +296,7 @@ Partial Public Class Scan
         If (width2 * height2 > maxWidth_sub * maxHeight_sub) Then
             isInsect = True
             ImageInsert(getptr(secBuf), insertBuf_sub, maxWidth_sub, maxHeight_sub, width2, height2)
-            newImg = New System.Drawing.Bitmap(width2, height2, width2 * 3, PixelFormat.Format24bppRgb, getptr(insertBuf_sub))
+            newImg = 帧位图(insertBuf_sub, width2, height2)
         Else
             isInsect = False
             newImg = secIMG
@@ -404,7 +404,7 @@ Partial Public Class Scan
         ' When material is not kept and multiPDFCombine is set, the frame goes only into the
         ' multi-page set. No file is written, no list entry is added and the suffix is not
         ' advanced.
-        If CheckBox保留素材.Checked = False And multiPDFCombine Then newImg.Dispose() : CAM1_img.Dispose() : Exit Sub
+        If CheckBox保留素材.Checked = False And multiPDFCombine Then newImg.Dispose() : Exit Sub
         If ComboBox文件类型.SelectedIndex = 1 Then
             FileName = FileName & ".jpg"
             FileSavePath1 = TextBox文件目录.Text & firstDirForSec & "\" & FileName
@@ -503,9 +503,9 @@ Partial Public Class Scan
                 ElseIf ComboBox语言.SelectedIndex = 5 Then
                     ShenFenZheng.Label身份证.Text = "Bitte nehmen Sie die Rückseite des Personalausweises"
                 ElseIf ComboBox语言.SelectedIndex = 6 Then
-                    CheckBox多页PDF.Text = "Il lato posteriore "
+                    ShenFenZheng.Label身份证.Text = "Il lato posteriore "
                 ElseIf ComboBox语言.SelectedIndex = 7 Then
-                    CheckBox多页PDF.Text = "Reversa"
+                    ShenFenZheng.Label身份证.Text = "Reversa"
                 End If
             Else
                 ImagesJoin.PictureBox1.BackgroundImage = oneBmp

@@ -358,8 +358,8 @@ Partial Public Class Scan
                 End If
             End If
         Next
-        ' i reaches 5 only when multi-crop is on and all five regions were skipped.
-        If i = 5 Then '没有待处理内容时,才建立跟着我拍文件夹
+        ' When every region tried (one, or five with multi-crop) was skipped, the whole frame is saved.
+        If i = 多图裁剪i Then '没有待处理内容时,才建立跟着我拍文件夹
             followUpPro()
         End If
         ' Clearing the first 40 values keeps the next call from reusing this frame's crop data.

@@ -546,7 +546,8 @@ Partial Public Class Scan
                 Else
                     ' Unlike the grey and black-and-white paths, this colour branch does not look
                     ' at 是否纠偏. With isCatchImg set, it always reads insertBuf at the combo-box
-                    ' size.
+                    ' size. 帧位图 copies the whitened buffer into a bitmap of its own: libgdiplus
+                    ' draws and JPEG-encodes a 24bpp bitmap made over outside memory wrongly.
                     If isCatchImg Then
                         Dim index As Integer = ComboBox主头分辨率.Text.LastIndexOf("*")
                         Dim st1 As String = ComboBox主头分辨率.Text.Substring(0, index)
@@ -554,14 +555,11 @@ Partial Public Class Scan
                         If RoateCount = 0 Or RoateCount = 2 Then
                             DelBackColor2(insertBuf, CInt(st1), CInt(st2))
                             ' 24bpp rows take three bytes per pixel, so the stride is width × 3.
-                            ' st1 * 3 multiplies a String, which VB converts to a number first:
-                            ' "3672" * 3 = 11016. CAM1_img wraps insertBuf directly here, so
-                            ' insertBuf must stay unchanged while CAM1_img is in use.
-                            CAM1_img = New Bitmap(CInt(st1), CInt(st2), CInt(st1 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                            CAM1_img = 帧位图(insertBuf, CInt(st1), CInt(st2))
                         End If
                         If RoateCount = 1 Or RoateCount = 3 Then
                             DelBackColor2(insertBuf, CInt(st2), CInt(st1))
-                            CAM1_img = New Bitmap(CInt(st2), CInt(st1), CInt(st2 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                            CAM1_img = 帧位图(insertBuf, CInt(st2), CInt(st1))
                         End If
                     ElseIf myMainCam.maxWidth = 3264 Then
                         Dim res12or13 As String = width12or13 & "*" & heigh12or13
@@ -575,9 +573,8 @@ Partial Public Class Scan
                             ComboBox主头分辨率.Text = "4480*3360" And Config.是否纠偏 = False OrElse ComboBox主头分辨率.Text = "4760*3580" And Config.是否纠偏 = False OrElse ComboBox主头分辨率.Text = "5152*3888" And Config.是否纠偏 = False OrElse ComboBox主头分辨率.Text = "5348*4120" And Config.是否纠偏 = False) Then
                             DelBackColor2(mainBuf, 图片宽度, 图片高度)
                             ' After DelBackColor2 the buffer holds three bytes per pixel. The
-                            ' stride is therefore 图片宽度 × 3 bytes, and CAM1_img reads mainBuf in
-                            ' place.
-                            CAM1_img = New Bitmap(图片宽度, 图片高度, 图片宽度 * 3, Imaging.PixelFormat.Format24bppRgb, getptr(mainBuf))
+                            ' stride is therefore 图片宽度 × 3 bytes.
+                            CAM1_img = 帧位图(mainBuf, 图片宽度, 图片高度)
                         Else
                             Dim index As Integer = ComboBox主头分辨率.Text.LastIndexOf("*")
                             Dim st1 As String = Val(ComboBox主头分辨率.Text.Substring(0, index))
@@ -585,11 +582,11 @@ Partial Public Class Scan
 
                             If RoateCount = 0 Or RoateCount = 2 Then
                                 DelBackColor2(insertBuf, CInt(st1), CInt(st2))
-                                CAM1_img = New Bitmap(CInt(st1), CInt(st2), CInt(st1 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st1), CInt(st2))
                             End If
                             If RoateCount = 1 Or RoateCount = 3 Then
                                 DelBackColor2(insertBuf, CInt(st2), CInt(st1))
-                                CAM1_img = New Bitmap(CInt(st2), CInt(st1), CInt(st2 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st2), CInt(st1))
                             End If
 
 
@@ -597,7 +594,7 @@ Partial Public Class Scan
                     ElseIf myMainCam.maxWidth = 4208 Or myMainCam.maxWidth = 4160 Then
                         If Not ((ComboBox主头分辨率.Text = "4896*3672" And Config.是否纠偏 = False) OrElse ComboBox主头分辨率.Text = "4640*3452" And Config.是否纠偏 = False OrElse ComboBox主头分辨率.Text = "5152*3888" And Config.是否纠偏 = False OrElse ComboBox主头分辨率.Text = "5348*4120" And Config.是否纠偏 = False) Then
                             DelBackColor2(mainBuf, 图片宽度, 图片高度)
-                            CAM1_img = New Bitmap(图片宽度, 图片高度, 图片宽度 * 3, Imaging.PixelFormat.Format24bppRgb, getptr(mainBuf))
+                            CAM1_img = 帧位图(mainBuf, 图片宽度, 图片高度)
                         Else
                             Dim index As Integer = ComboBox主头分辨率.Text.LastIndexOf("*")
                             Dim st1 As String = Val(ComboBox主头分辨率.Text.Substring(0, index))
@@ -605,18 +602,18 @@ Partial Public Class Scan
 
                             If RoateCount = 0 Or RoateCount = 2 Then
                                 DelBackColor2(insertBuf, CInt(st1), CInt(st2))
-                                CAM1_img = New Bitmap(CInt(st1), CInt(st2), CInt(st1 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st1), CInt(st2))
                             End If
                             If RoateCount = 1 Or RoateCount = 3 Then
                                 DelBackColor2(insertBuf, CInt(st2), CInt(st1))
-                                CAM1_img = New Bitmap(CInt(st2), CInt(st1), CInt(st2 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st2), CInt(st1))
                             End If
 
                         End If
                     ElseIf myMainCam.maxWidth = 4608 Or myMainCam.maxWidth = 4656 Then
                         If Not (ComboBox主头分辨率.Text = "5280*3988" And Config.是否纠偏 = False OrElse ComboBox主头分辨率.Text = "5152*3888" And Config.是否纠偏 = False) Then
                             DelBackColor2(mainBuf, 图片宽度, 图片高度)
-                            CAM1_img = New Bitmap(图片宽度, 图片高度, 图片宽度 * 3, Imaging.PixelFormat.Format24bppRgb, getptr(mainBuf))
+                            CAM1_img = 帧位图(mainBuf, 图片宽度, 图片高度)
                         Else
                             Dim index As Integer = ComboBox主头分辨率.Text.LastIndexOf("*")
                             Dim st1 As String = Val(ComboBox主头分辨率.Text.Substring(0, index))
@@ -624,11 +621,11 @@ Partial Public Class Scan
 
                             If RoateCount = 0 Or RoateCount = 2 Then
                                 DelBackColor2(insertBuf, CInt(st1), CInt(st2))
-                                CAM1_img = New Bitmap(CInt(st1), CInt(st2), CInt(st1 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st1), CInt(st2))
                             End If
                             If RoateCount = 1 Or RoateCount = 3 Then
                                 DelBackColor2(insertBuf, CInt(st2), CInt(st1))
-                                CAM1_img = New Bitmap(CInt(st2), CInt(st1), CInt(st2 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st2), CInt(st1))
                             End If
                         End If
                     ElseIf myMainCam.maxWidth = 2592 Then
@@ -637,7 +634,7 @@ Partial Public Class Scan
                         ' paths use a different list for this camera, gated by the is500to flags.
                         If Not ((ComboBox主头分辨率.Text = "2000*1600" And Config.是否纠偏 = False) OrElse ComboBox主头分辨率.Text = "2592*1944" And Config.是否纠偏 = False) Then
                             DelBackColor2(mainBuf, 图片宽度, 图片高度)
-                            CAM1_img = New Bitmap(图片宽度, 图片高度, 图片宽度 * 3, Imaging.PixelFormat.Format24bppRgb, getptr(mainBuf))
+                            CAM1_img = 帧位图(mainBuf, 图片宽度, 图片高度)
                         Else
                             Dim index As Integer = ComboBox主头分辨率.Text.LastIndexOf("*")
                             Dim st1 As String = Val(ComboBox主头分辨率.Text.Substring(0, index))
@@ -645,17 +642,17 @@ Partial Public Class Scan
 
                             If RoateCount = 0 Or RoateCount = 2 Then
                                 DelBackColor2(insertBuf, CInt(st1), CInt(st2))
-                                CAM1_img = New Bitmap(CInt(st1), CInt(st2), CInt(st1 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st1), CInt(st2))
                             End If
                             If RoateCount = 1 Or RoateCount = 3 Then
                                 DelBackColor2(insertBuf, CInt(st2), CInt(st1))
-                                CAM1_img = New Bitmap(CInt(st2), CInt(st1), CInt(st2 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st2), CInt(st1))
                             End If
                         End If
                     ElseIf myMainCam.maxWidth = 2592 Then
                         If Not (ComboBox主头分辨率.Text = "3264*2448" And Config.是否纠偏 = False OrElse ComboBox主头分辨率.Text = "3672*2856" And Config.是否纠偏 = False OrElse ComboBox主头分辨率.Text = "4000*3000" And Config.是否纠偏 = False) Then
                             DelBackColor2(mainBuf, 图片宽度, 图片高度)
-                            CAM1_img = New Bitmap(图片宽度, 图片高度, 图片宽度 * 3, Imaging.PixelFormat.Format24bppRgb, getptr(mainBuf))
+                            CAM1_img = 帧位图(mainBuf, 图片宽度, 图片高度)
                         Else
                             Dim index As Integer = ComboBox主头分辨率.Text.LastIndexOf("*")
                             Dim st1 As String = Val(ComboBox主头分辨率.Text.Substring(0, index))
@@ -663,17 +660,17 @@ Partial Public Class Scan
 
                             If RoateCount = 0 Or RoateCount = 2 Then
                                 DelBackColor2(insertBuf, CInt(st1), CInt(st2))
-                                CAM1_img = New Bitmap(CInt(st1), CInt(st2), CInt(st1 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st1), CInt(st2))
                             End If
                             If RoateCount = 1 Or RoateCount = 3 Then
                                 DelBackColor2(insertBuf, CInt(st2), CInt(st1))
-                                CAM1_img = New Bitmap(CInt(st2), CInt(st1), CInt(st2 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st2), CInt(st1))
                             End If
                         End If
                     ElseIf myMainCam.maxWidth = 3840 Then
                         If Not ((ComboBox主头分辨率.Text = "4896*3672" And Config.是否纠偏 = False) OrElse ComboBox主头分辨率.Text = "4480*3360" And Config.是否纠偏 = False OrElse ComboBox主头分辨率.Text = "4000*3000" And Config.是否纠偏 = False OrElse ComboBox主头分辨率.Text = "4608*3456" And Config.是否纠偏 = False) Then
                             DelBackColor2(mainBuf, 图片宽度, 图片高度)
-                            CAM1_img = New Bitmap(图片宽度, 图片高度, 图片宽度 * 3, Imaging.PixelFormat.Format24bppRgb, getptr(mainBuf))
+                            CAM1_img = 帧位图(mainBuf, 图片宽度, 图片高度)
                         Else
                             Dim index As Integer = ComboBox主头分辨率.Text.LastIndexOf("*")
                             Dim st1 As String = Val(ComboBox主头分辨率.Text.Substring(0, index))
@@ -681,11 +678,11 @@ Partial Public Class Scan
 
                             If RoateCount = 0 Or RoateCount = 2 Then
                                 DelBackColor2(insertBuf, CInt(st1), CInt(st2))
-                                CAM1_img = New Bitmap(CInt(st1), CInt(st2), CInt(st1 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st1), CInt(st2))
                             End If
                             If RoateCount = 1 Or RoateCount = 3 Then
                                 DelBackColor2(insertBuf, CInt(st2), CInt(st1))
-                                CAM1_img = New Bitmap(CInt(st2), CInt(st1), CInt(st2 * 3), Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                CAM1_img = 帧位图(insertBuf, CInt(st2), CInt(st1))
                             End If
                         End If
                     Else
@@ -695,27 +692,27 @@ Partial Public Class Scan
                         If (myMainCam.maxWidth = 1600 And Config.是否纠偏 = False) Then
                             If ComboBox主头分辨率.SelectedIndex <> 0 Then
                                 DelBackColor2(mainBuf, 图片宽度, 图片高度)
-                                CAM1_img = New Bitmap(图片宽度, 图片高度, 图片宽度 * 3, Imaging.PixelFormat.Format24bppRgb, getptr(mainBuf))
+                                CAM1_img = 帧位图(mainBuf, 图片宽度, 图片高度)
                             Else
                                 If RoateCount = 0 Or RoateCount = 2 Then
                                     DelBackColor2(insertBuf, 2000, 1600)
                                     ' Worked size: stride 2000 × 3 = 6000 bytes, so insertBuf must
                                     ' hold at least 6000 × 1600 = 9,600,000 bytes. The rotated
                                     ' case below needs the same total with a 4800-byte stride.
-                                    CAM1_img = New Bitmap(2000, 1600, (2000) * 3, Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                    CAM1_img = 帧位图(insertBuf, 2000, 1600)
                                 End If
                                 If RoateCount = 1 Or RoateCount = 3 Then
                                     DelBackColor2(insertBuf, 1600, 2000)
-                                    CAM1_img = New Bitmap(1600, 2000, (1600) * 3, Imaging.PixelFormat.Format24bppRgb, getptr(insertBuf))
+                                    CAM1_img = 帧位图(insertBuf, 1600, 2000)
                                 End If
                             End If
                         Else
                             DelBackColor2(mainBuf, 图片宽度, 图片高度)
-                            CAM1_img = New Bitmap(图片宽度, 图片高度, 图片宽度 * 3, Imaging.PixelFormat.Format24bppRgb, getptr(mainBuf))
+                            CAM1_img = 帧位图(mainBuf, 图片宽度, 图片高度)
                         End If
                     End If
 
-                    ' In every background-removal path, CAM1_img was built over a buffer rather
+                    ' In every background-removal path, CAM1_img was built from a buffer rather
                     ' than from GetBmp, so GetBmp is no longer needed and is released.
                     If GetBmp IsNot Nothing Then
                         GetBmp.Dispose()
@@ -723,7 +720,7 @@ Partial Public Class Scan
                 End If
             End If
             ' JoinInMainCam 0 means no merge. The frame goes to followUpPro unless deskewing is
-            ' on, in which case 纠偏拍照 takes it. When the second-camera checkbox is off, the same
+            ' on, in which case 纠偏拍照 takes it. When the second camera is not open, the same
             ' choice is made whatever JoinInMainCam holds.
             If JoinInMainCam = 0 Then
                 If Config.是否纠偏 = False Then
@@ -731,7 +728,7 @@ Partial Public Class Scan
                 Else
                     纠偏拍照()
                 End If
-            ElseIf CheckBox打开副摄像头.Checked = True Then
+            ElseIf isOpenSecCam Then
                 ' With the second camera on, 1 pastes its frame onto the main one, while 2 and 3
                 ' hand off to 主副图像合并函数 with 1 or 2. Any other value runs no follow-up step at all.
                 If JoinInMainCam = 1 Then '只保存副头的图片
@@ -739,12 +736,12 @@ Partial Public Class Scan
                     Dim g As Graphics
                     Dim convertRate1 As Double
                     ' The preview is scaled to fit Panel11, so the larger of the two ratios is the
-                    ' real factor from panel pixels to camera pixels. Example: a 3264 × 2448
-                    ' camera in an 800 × 500 panel gives 2448 / 500 = 4.896 and 3264 / 800 = 4.08,
+                    ' real factor from panel pixels to image pixels. Example: a 3264 × 2448
+                    ' image in an 800 × 500 panel gives 2448 / 500 = 4.896 and 3264 / 800 = 4.08,
                     ' so 4.896 is used.
-                    convertRate1 = myMainCam.height / Panel11.Height
+                    convertRate1 = CAM1_img.Height / Panel11.Height
                     Dim convertRate2 As Double
-                    convertRate2 = myMainCam.width / Panel11.Width
+                    convertRate2 = CAM1_img.Width / Panel11.Width
                     If convertRate1 < convertRate2 Then '因为按比例缩小为适应panel，所以<=
                         convertRate1 = convertRate2
                     End If
@@ -762,11 +759,11 @@ Partial Public Class Scan
                     ' the same way from 图片起始Y.
                     y1 = If(图片起始Y >= 0, 0, 0 - 图片起始Y)
 
-                    ' The second frame's panel position, less the panel origin and the x1/y1
-                    ' shift, is scaled into camera pixels and rounded. Example: secCamLeft 300,
+                    ' The second frame's panel position and size, less the panel origin and the x1/y1
+                    ' shift, are scaled into image pixels and rounded. Example: Panel10.Left 300,
                     ' Panel11.Left 100 and x1 20 at rate 4.896 give Round(180 × 4.896) =
                     ' Round(881.28) = 881.
-                    g.DrawImage(bitmap1, CInt(Math.Round((Config.secCamLeft - Panel11.Left - x1) * convertRate1)), CInt(Math.Round((Config.secCamTop - Panel11.Top - y1) * convertRate1)))
+                    g.DrawImage(bitmap1, CInt(Math.Round((Panel10.Left - Panel11.Left - x1) * convertRate1)), CInt(Math.Round((Panel10.Top - Panel11.Top - y1) * convertRate1)), CInt(Panel10.Width * convertRate1), CInt(Panel10.Height * convertRate1))
                     '因为有偏移量如果小于0时则，会出现内存错误情况（CreateDIBSection failed.）
                     g.Dispose()
                     ' The main frame has already been drawn into bitmap2, so the old CAM1_img can

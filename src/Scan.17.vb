@@ -100,7 +100,7 @@ Partial Public Class Scan
 
     ''' <summary>
     ''' Merges two or four shots into one image, names it by Config.命名方式, saves it in the chosen
-    ''' format, adds a thumbnail and disposes all source bitmaps. mergeDire 0 stacks the shots top
+    ''' format and adds a thumbnail; the shots are kept for display. mergeDire 0 stacks the shots top
     ''' to bottom. Any other value places them left to right. If mergeCount is neither 2 nor 4,
     ''' mergeBmp stays Nothing.
     ''' </summary>
@@ -135,8 +135,8 @@ Partial Public Class Scan
                     tmpMaxHeight = tmpMaxHeight / 4
                     tmpMaxHeight = tmpMaxHeight * 4
                     ' The gap is set in tenths of the first shot's height. Height 600 with spacing
-                    ' "2" gives 120 px. CInt throws if the text is not numeric.
-                    tmpMiddleHeight = oneBmp.Height * CInt(TextBox身份证间距.Text) / 10
+                    ' "2" gives 120 px. Text that is not a number (or empty) counts as 0.
+                    tmpMiddleHeight = oneBmp.Height * Val(TextBox身份证间距.Text) / 10
 
                     mergeBmp = New Bitmap(tmpMaxWidth, tmpMaxHeight)
                     Dim mergeGraphics As Graphics = Graphics.FromImage(mergeBmp)
@@ -343,21 +343,11 @@ Partial Public Class Scan
         End If
         multiPDFpPro(imgName, mergeBmp)
         ' When shots are being combined into a multi-page PDF, nothing is saved here. There is
-        ' also no thumbnail and no UpdateSuffix, and every bitmap is disposed before returning.
+        ' also no thumbnail and no UpdateSuffix, and the merged bitmap is disposed before returning.
+        ' The shots stay: ImagesJoin or ShenFenZheng still shows them, and 合并拍照 or the end of the
+        ' mode disposes them.
         If CheckBox保留素材.Checked = False And multiPDFCombine = True Then
             mergeBmp.Dispose()
-            If oneBmp IsNot Nothing Then
-                oneBmp.Dispose()
-            End If
-            If twoBmp IsNot Nothing Then
-                twoBmp.Dispose()
-            End If
-            If threeBmp IsNot Nothing Then
-                threeBmp.Dispose()
-            End If
-            If fourBmp IsNot Nothing Then
-                fourBmp.Dispose()
-            End If
             Return
         End If
         ' File type index: 0 bmp, 1 jpg, 2 tif, 3 pdf, 4 png, 5 gif. Any other index saves nothing
@@ -447,22 +437,9 @@ Partial Public Class Scan
         Catch ex As Exception
 
         End Try
-        ' Bitmaps are disposed even if the thumbnail or OCR step threw, because those errors are
-        ' swallowed above.
+        ' The merged bitmap is disposed even if the thumbnail or OCR step threw, because those
+        ' errors are swallowed above; the shots stay for the window that shows them.
         mergeBmp.Dispose()
-
-        If oneBmp IsNot Nothing Then
-            oneBmp.Dispose()
-        End If
-        If twoBmp IsNot Nothing Then
-            twoBmp.Dispose()
-        End If
-        If threeBmp IsNot Nothing Then
-            threeBmp.Dispose()
-        End If
-        If fourBmp IsNot Nothing Then
-            fourBmp.Dispose()
-        End If
         UpdateSuffix()
 
     End Sub
@@ -482,8 +459,8 @@ Partial Public Class Scan
         If ListView1.SelectedItems.Count < 1 Then
             Return
         End If
-        ' mIndex is the first selected item, but oldFilenName and renameFolder come from the last
-        ' one in the loop.
+        ' The edit starts on the first selected item; ListView1_AfterLabelEdit takes the index,
+        ' name and folder of the item edited.
         mIndex = ListView1.SelectedItems(0).Index
         Try
             SI = ListView1.SelectedItems.GetEnumerator()

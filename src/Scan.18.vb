@@ -526,7 +526,8 @@ Partial Public Class Scan
         'LockBits方法锁定此 Bitmap 对象的像素数据，并将指定的图片锁定在内存中。三个参数 rec 是 Rectangle 结构，它指定要锁定的矩形区域；
         'flags 是 ImageLockMode 枚举的成员，它指定如何访问该像素数据；format 是 PixelFormat 枚举的成员，
         '它指定该像素数据的格式。
-        bmData = mbmp.LockBits(New Rectangle(0, 0, mbmp.Width, mbmp.Height), ImageLockMode.ReadOnly, PixelFormat.Format24bppRgb)
+        ' ReadWrite: the rows are mirrored in place, and writes through a ReadOnly lock may be dropped.
+        bmData = mbmp.LockBits(New Rectangle(0, 0, mbmp.Width, mbmp.Height), ImageLockMode.ReadWrite, PixelFormat.Format24bppRgb)
 
         'PixelFormat枚举为每个颜色数据指定格式。Format24bppRgb表明一个颜色数据用24位表示：其中red, green,
         'blue各用8位。
@@ -592,7 +593,8 @@ Partial Public Class Scan
         Dim ss As Integer
 
         ' Locking as Format24bppRgb gives three bytes per pixel, which all offsets below assume.
-        bmData = mbmp.LockBits(New Rectangle(0, 0, mbmp.Width, mbmp.Height), ImageLockMode.ReadOnly, PixelFormat.Format24bppRgb)
+        ' ReadWrite, as the whitened copy is written back through this lock.
+        bmData = mbmp.LockBits(New Rectangle(0, 0, mbmp.Width, mbmp.Height), ImageLockMode.ReadWrite, PixelFormat.Format24bppRgb)
         Stride = bmData.Stride
         Scan0 = bmData.Scan0
         cNum = mbmp.Height * Stride - 1

@@ -120,9 +120,9 @@ Partial Public Class Scan
         ElseIf ComboBox语言.SelectedIndex = 5 Then
             MsgBox("Bitte benutzen Sie unsere Ausrüstung!")
         ElseIf ComboBox语言.SelectedIndex = 6 Then
-            CheckBox多页PDF.Text = "Per favore usa l'attrezzatura della nostra azienda! "
+            MsgBox("Per favore usa l'attrezzatura della nostra azienda! ")
         ElseIf ComboBox语言.SelectedIndex = 7 Then
-            CheckBox多页PDF.Text = "¡Por favor, utilice el equipo de nuestra empresa!"
+            MsgBox("¡Por favor, utilice el equipo de nuestra empresa!")
         End If
         Return False
     End Function

@@ -63,7 +63,7 @@ Partial Public Class Scan
         Public isMirrorBitmap As Integer
     End Structure
 
-    Private Delegate Function hgbenc_init(ByVal file As IntPtr, ByVal w As Integer, ByVal h As Integer, ByVal bitrate As Integer, ByVal fps As Integer, ByVal audioHZ As Integer, ByVal audioBPS As Integer, ByVal audioCHN As Integer, ByVal size() As Integer) As Integer
+    Private Delegate Function hgbenc_init(ByVal file() As Byte, ByVal w As Integer, ByVal h As Integer, ByVal bitrate As Integer, ByVal fps As Integer, ByVal audioHZ As Integer, ByVal audioBPS As Integer, ByVal audioCHN As Integer, ByVal size() As Integer) As Integer
     Private Delegate Function hgbenc_video(ByVal buf As IntPtr, ByVal width As Integer, ByVal height As Integer, ByVal len As Integer, ByVal frameIndex As Integer) As Integer
     Private Delegate Sub hgbenc_deinit()
     Private Delegate Function initAudioWork() As Integer

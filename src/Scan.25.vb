@@ -246,31 +246,30 @@ Partial Public Class Scan
 
         If dir <> 0 Then
             If dir = 1 Then
-                ' For a quarter turn the canvas swaps width and height, so a 4000x3000 input gets
-                ' a 3000x4000 canvas.
-                Dim afterImage As New Bitmap(inputImage.Height, inputImage.Width)
+                ' The image is drawn into afterImage (32bpp ARGB), which is turned: libgdiplus
+                ' crashes turning a 24bpp bitmap. The caller's bitmap stays as it was, so callers
+                ' take the returned image, a separate clone of afterImage.
+                Dim afterImage As New Bitmap(inputImage.Width, inputImage.Height)
                 Dim g As Graphics = Graphics.FromImage(afterImage)
-                ' RotateFlip turns the caller's bitmap in place, so the passed image is rotated
-                ' too; the returned image is a separate clone of afterImage.
-                inputImage.RotateFlip(RotateFlipType.Rotate270FlipNone)
                 g.DrawImage(inputImage, 0, 0)
                 g.Dispose()
+                afterImage.RotateFlip(RotateFlipType.Rotate270FlipNone)
                 inputImage = afterImage.Clone
                 afterImage.Dispose()
             ElseIf dir = 2 Then
                 Dim afterImage As New Bitmap(inputImage.Width, inputImage.Height)
                 Dim g As Graphics = Graphics.FromImage(afterImage)
-                inputImage.RotateFlip(RotateFlipType.Rotate180FlipNone)
                 g.DrawImage(inputImage, 0, 0)
                 g.Dispose()
+                afterImage.RotateFlip(RotateFlipType.Rotate180FlipNone)
                 inputImage = afterImage.Clone
                 afterImage.Dispose()
             ElseIf dir = 3 Then
-                Dim afterImage As New Bitmap(inputImage.Height, inputImage.Width)
+                Dim afterImage As New Bitmap(inputImage.Width, inputImage.Height)
                 Dim g As Graphics = Graphics.FromImage(afterImage)
-                inputImage.RotateFlip(RotateFlipType.Rotate90FlipNone)
                 g.DrawImage(inputImage, 0, 0)
                 g.Dispose()
+                afterImage.RotateFlip(RotateFlipType.Rotate90FlipNone)
                 inputImage = afterImage.Clone
                 afterImage.Dispose()
             End If
@@ -280,9 +279,9 @@ Partial Public Class Scan
 
 
     Public Function CheckNameRule() As Boolean
-        ' An empty suffix fails without touching the config; an empty naming rule is still
-        ' accepted.
-        If TextBox后缀.Text = "" Then Return False
+        ' An empty suffix fails without touching the config in the custom naming mode (1), the
+        ' only one that uses it; an empty naming rule is still accepted.
+        If TextBox后缀.Text = "" And Config.命名方式 = 1 Then Return False
         Config.命名后缀 = TextBox后缀.Text
         Config.命名规则 = TextBox命名.Text
         Return True

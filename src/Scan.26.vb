@@ -164,6 +164,8 @@ Partial Public Class Scan
             tempVideoY = 0
         End If
         Dim szFeaFinger((videoWidth * videoHeight * 4)) As Byte
+        ' xxptrCatch is set once it holds a frame: startVideo waits for it.
+        catchData(xxptr, getptr(szFeaFinger), videoWidth, videoHeight, tempVideoX, tempVideoY, videoWidthOrignal, videoHeightOrignal)
         xxptrCatch = getptr(szFeaFinger)
         While isVideoWorking
             Dim ImgWidthTemp As Integer = ImgWidth
@@ -173,18 +175,26 @@ Partial Public Class Scan
                 ImgHeightTemp = ImgWidth
             End If
             ' Capture runs only while the frame size and rotation match the values taken at start.
-            ' Any change clears isVideoWorking, which also ends the encoder loop in startVideo.
+            ' Any change stops the recording as the stop button does, which also ends the encoder
+            ' loop in startVideo.
             If videoWidthOrignal = ImgWidthTemp And videoHeightOrignal = ImgHeightTemp Then
                 catchData(xxptr, xxptrCatch, videoWidth, videoHeight, tempVideoX, tempVideoY, videoWidthOrignal, videoHeightOrignal)
             Else
-                isVideoWorking = False
+                Me.Invoke(New ThreadUiRefrehButton录像(AddressOf RefrehButton录像), 0)
                 Exit While
             End If
 
         End While
+        ' xxptrCatch points into this buffer until the recording ends.
+        xxptrCatch = IntPtr.Zero
+        GC.KeepAlive(szFeaFinger)
     End Sub
 
     Private Sub startVideo()
+        ' CatchVideoData sets the recorded size and then xxptrCatch.
+        While xxptrCatch = IntPtr.Zero And isVideoWorking
+            Thread.Sleep(10)
+        End While
         Dim cvbr As Integer = 400000
 
         ' The bitrate goes up in steps with the recorded width: below 650, below 1280, below 1900,
@@ -202,11 +212,10 @@ Partial Public Class Scan
         Dim temp_push As Integer = videoFrame
         Dim videoPathString As String = videoPath & "\" & videoFileName
         ' Encoding.Default is the system ANSI code page. Path characters outside it are encoded as
-        ' '?'.
-        Dim filename1() As Byte = System.Text.Encoding.Default.GetBytes(videoPathString)
-        Dim file1 As IntPtr = getptr(filename1)
+        ' '?'. The encoder takes a NUL-terminated string.
+        Dim filename1() As Byte = System.Text.Encoding.Default.GetBytes(videoPathString & vbNullChar)
         Dim FrameArray(10) As Integer
-        Dim Tempp As Integer = modehgbenc_init.Invoke(file1, videoWidth, videoHeight, cvbr, temp_push, 44100, 64000, 2, FrameArray)
+        Dim Tempp As Integer = modehgbenc_init.Invoke(filename1, videoWidth, videoHeight, cvbr, temp_push, 44100, 64000, 2, FrameArray)
 
         Dim ret As Integer = modeinitAudioWork.Invoke()
 
@@ -223,7 +232,7 @@ Partial Public Class Scan
             If GetTickCount() - CountTempTime >= gelv * frameIndex Then
                 frameIndex = frameIndex + 1
 
-                modehgbenc_video.Invoke(xxptr, videoWidth, videoHeight, videoWidth * videoHeight * 3, frameIndex)
+                modehgbenc_video.Invoke(xxptrCatch, videoWidth, videoHeight, videoWidth * videoHeight * 3, frameIndex)
 
             End If
             ' audioWork runs on every pass of the loop, not only on frame ticks.
@@ -260,12 +269,11 @@ Partial Public Class Scan
         frameIndex = 0
         Dim temp_push As Integer = videoFrame
         Dim videoPathString As String = videoPath & "\" & videoFileName
-        Dim filename1() As Byte = System.Text.Encoding.Default.GetBytes(videoPathString)
-        Dim file1 As IntPtr = getptr(filename1)
+        Dim filename1() As Byte = System.Text.Encoding.Default.GetBytes(videoPathString & vbNullChar)
         Dim FrameArray(10) As Integer
         ' The encoded frame is ImgWidth wide and twice ImgHeight tall. This is why InitVido starts
         ' this only when the secondary camera is exactly ImgWidth x ImgHeight.
-        Dim Tempp As Integer = modehgbenc_init.Invoke(file1, ImgWidth, ImgHeight * 2, cvbr, temp_push, 44100, 64000, 2, FrameArray)
+        Dim Tempp As Integer = modehgbenc_init.Invoke(filename1, ImgWidth, ImgHeight * 2, cvbr, temp_push, 44100, 64000, 2, FrameArray)
 
         Dim ret As Integer = modeinitAudioWork.Invoke()
 
@@ -277,12 +285,15 @@ Partial Public Class Scan
             If GetTickCount() - CountTempTime >= gelv * frameIndex Then
                 frameIndex = frameIndex + 1
 
-                modehgbenc_video.Invoke(xxptrVideo, ImgWidth, ImgHeight * 2, videoWidth * videoHeight * 3, frameIndex)
+                ' The main frame above the secondary one.
+                getvideoDataDouble(xxptr, bufo2, ImgWidth, ImgHeight, xxptrVideo)
+                modehgbenc_video.Invoke(xxptrVideo, ImgWidth, ImgHeight * 2, ImgWidth * ImgHeight * 2 * 3, frameIndex)
 
             End If
             modeaudioWork.Invoke()
         End While
         xxptrVideo = 0
+        GC.KeepAlive(szFeaFinger)
         modeCloseWave.Invoke()
         modehgbenc_deinit.Invoke()
         invokeDll.FreeLibraryDll()
@@ -843,6 +854,11 @@ Partial Public Class Scan
         Next
         mySecCam.width = sImgWidth(widindex)
         mySecCam.height = sImgHeight(widindex)
+        ' The widest size is the most a secondary frame holds; larger entries are interpolated
+        ' into insertBuf_sub by 副头拍照.
+        maxWidth_sub = mySecCam.width
+        maxHeight_sub = mySecCam.height
+        ReDim insertBuf_sub(sImgWidth.Max() * sImgHeight.Max() * 3)
         Me.ComboBox副头分辨率.SelectedIndex = widindex
         Dim isPidPass As Boolean = 判断PID是否通过(mySecCam.id)
         ' The camera is opened only when the PID check passes. An exception from OpenCamera2 is
@@ -1007,12 +1023,13 @@ Partial Public Class Scan
         Dim byteArr As Byte()
         Dim path As String
         If Not Me.CheckBox多页PDF.Checked Then
-            ' Pages are written out only if at least one was added. The path goes to pdf_save as
-            ' GB2312 bytes.
+            ' Pages are written out, and then encrypted, only if at least one was added. The path
+            ' goes to pdf_save as GB2312 bytes.
             If thePdfCount > 0 Then
                 path = multiPDFpath
                 byteArr = Encoding.GetEncoding("gb2312").GetBytes(path)
                 pdf_save(byteArr)
+                Me.PdfEncrypt(multiPDFpath)
             End If
             thePdfCount = 0
             multiPDFCombine = False
@@ -1025,7 +1042,6 @@ Partial Public Class Scan
             End If
             Me.Label12.Text = thePdfCount
             Me.Label12.Enabled = False
-            Me.PdfEncrypt(multiPDFpath)
 
             If Not Me.CheckBox保留素材.Checked Then
                 Me.UpdateSuffix()

@@ -141,7 +141,9 @@ Partial Public Class Scan
             坐标变换(x1, y1, RoateCount)
             point1_rec = New Point(x1 / 4, y1 / 4)
             point2_rec = New Point(x, y)
-            RcDraw = New Rectangle(point1_rec.X, point1_rec.Y, point2_rec.X - point1_rec.X, point2_rec.Y - point1_rec.Y)
+            ' Kept with a top-left origin and positive size, as Panel11_MouseUp makes it, so a frame
+            ' dragged up or left is drawn while it is dragged.
+            RcDraw = New Rectangle(Math.Min(point1_rec.X, point2_rec.X), Math.Min(point1_rec.Y, point2_rec.Y), Math.Abs(point2_rec.X - point1_rec.X), Math.Abs(point2_rec.Y - point1_rec.Y))
         Else
             Dim dx As Integer = x - Drag_X
             Dim dy As Integer = y - Drag_Y

@@ -110,8 +110,9 @@ Partial Public Class Scan
                 DelBackColor2(mainBuf, 图片宽度, 图片高度)
 
 
-                ' mainBuf is read as three bytes per pixel here, so the stride is width * 3.
-                CAM1_img = New Bitmap(图片宽度, 图片高度, 图片宽度 * 3, Imaging.PixelFormat.Format24bppRgb, getptr(mainBuf))
+                ' mainBuf is read as three bytes per pixel here, so the stride is width * 3. It is
+                ' copied: libgdiplus draws a 24bpp bitmap made over outside memory as blank.
+                CAM1_img = 帧位图(mainBuf, 图片宽度, 图片高度)
                 If GetBmp IsNot Nothing Then
                     GetBmp.Dispose()  '这个有所区别,直接赋值的话，相关联系就切不断了
                 End If
@@ -488,8 +489,8 @@ Partial Public Class Scan
                 Dim fileExt As String
 
                 For i = 0 To strPath.Length - 1
-                    ' The extension is taken as the last three characters, lowercased.
-                    fileExt = Strings.Right(strPath(i), 3)
+                    ' The extension is taken after the last ".", lowercased.
+                    fileExt = Mid(strPath(i), InStrRev(strPath(i), ".") + 1)
                     fileExt = fileExt.ToLower()
 
                     If fileExt = "jpg" Or fileExt = "bmp" Or fileExt = "png" Or fileExt = "tif" Or fileExt = "tiff" Or fileExt = "gif" Then

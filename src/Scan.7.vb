@@ -425,8 +425,8 @@ Partial Public Class Scan
 
     ''' <summary>
     ''' The native call fills bb with zero-terminated GB2312 bytes. The text up to the last colon is
-    ''' returned, for example "ABC123:x" gives "ABC123". An empty first byte, or no zero in the
-    ''' first 1024 bytes, returns "".
+    ''' returned, for example "ABC123:x" gives "ABC123"; a text without a colon is returned whole.
+    ''' An empty first byte, or no zero in the first 1024 bytes, returns "".
     ''' </summary>
     Public Function GetBarCode(ByVal imgptr As IntPtr, ByVal ww As Integer, ByVal hh As Integer) As String
         Dim rv As Integer = 0
@@ -454,7 +454,7 @@ Partial Public Class Scan
                 tt(kk) = bb(kk)
             Next kk
             myBarStr = System.Text.Encoding.GetEncoding("gb2312").GetString(tt)
-            myBarStr = myBarStr.Substring(0, myBarStr.LastIndexOf(":"))
+            If myBarStr.LastIndexOf(":") >= 0 Then myBarStr = myBarStr.Substring(0, myBarStr.LastIndexOf(":"))
         End If
 
         Return myBarStr

@@ -158,7 +158,8 @@ Partial Public Class Scan
             Next
             st = Encoding.GetEncoding("gb2312").GetString(m)
             ' Each decoded code is appended to Qrcode.txt with a timestamp in 12-hour hh form,
-            ' followed by a blank line.
+            ' followed by a blank line. The Desktop folder is made first when the home has none.
+            Directory.CreateDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
             Dim sw As System.IO.StreamWriter = File.AppendText(System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\\" & "Qrcode.txt")
             Dim dtNow As DateTime = System.DateTime.Now
             sw.Write(dtNow.ToString("yyyy-MM-dd hh:mm:ss") + vbNewLine & st & vbNewLine & vbNewLine)
@@ -305,11 +306,19 @@ Partial Public Class Scan
 
     '文件重命名
     Private Sub ListView1_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles ListView1.AfterLabelEdit
-        newFilenName = e.Label
+        ' Mono's label editor keeps the line break of the Enter that ends the edit: it is dropped,
+        ' and the item text is set below from the name without it.
+        newFilenName = Replace(e.Label, vbLf, "")
+        e.CancelEdit = True
         ' Label is Nothing when the edit is cancelled or the text is left unchanged.
-        If newFilenName Is Nothing Then
+        If newFilenName Is Nothing OrElse newFilenName = ListView1.Items(e.Item).Text Then
             Exit Sub
         End If
+        ' The item edited (through 重命名 or straight in the list) gives the index, the old name and
+        ' the folder up to its last "\" or "/".
+        mIndex = e.Item
+        oldFilenName = ListView1.Items(mIndex).Text
+        renameFolder = Microsoft.VisualBasic.Left(ListView1.Items(mIndex).Name, ListView1.Items(mIndex).Name.LastIndexOfAny({"\"c, "/"c}) + 1)
         If InStr(newFilenName, "?") > 0 Or InStr(newFilenName, "\") > 0 Or InStr(newFilenName, "/") > 0 Or InStr(newFilenName, "*") > 0 Or InStr(newFilenName, "|") > 0 Or InStr(newFilenName, "<") > 0 Or InStr(newFilenName, ">") > 0 Or InStr(newFilenName, ":") > 0 Then
             CharIsNormal = False
         End If
@@ -322,6 +331,7 @@ Partial Public Class Scan
             If Not File.Exists(renameFolder & newFilenName) Then
                 FileSystem.Rename(renameFolder & oldFilenName, renameFolder & newFilenName)
                 ListView1.Items(mIndex).Name = renameFolder & newFilenName
+                ListView1.Items(mIndex).Text = newFilenName
             Else
                 ' Messages exist for language indexes 0 to 7. Any other index shows nothing.
                 If ComboBox语言.SelectedIndex = 0 Then

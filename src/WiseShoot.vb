@@ -61,8 +61,9 @@ Public Class WiseShoot
 
     '检测暂停
     Private Sub Button暂停_Click(sender As Object, e As EventArgs) Handles Button暂停.Click
-        ' isStop toggles on each press: the first press pauses and shows the Continue caption, the
-        ' next restores Pause.
+        ' isStop toggles on each press: the first press pauses detection and shows the Continue
+        ' caption, the next resumes it and restores Pause.
+        Scan.Timer智能连拍.Enabled = isStop
         If isStop = True Then
             isStop = False
             If Scan.ComboBox语言.SelectedIndex = 0 Then

@@ -28,15 +28,14 @@ void hgbenc_deinit(void)
     encoder = 0;
 }
 
-/* file: the bytes of a managed Byte() (UTF-8 path, not NUL-terminated); its element count is in
- * the size_t before element 0. Returns 0 when ffmpeg was started, -1 otherwise. */
+/* file: the UTF-8 path, NUL-terminated ("\" taken as "/"). Returns 0 when ffmpeg was started, -1
+ * otherwise. */
 int hgbenc_init(const char *file, int w, int h, int bitrate, int fps, int audioHz, int audioBps,
                 int audioCh, int *size)
 {
     hgbenc_deinit();
     if (!file || w <= 0 || h <= 0 || fps <= 0) return -1;
-    size_t n = ((const size_t *)file)[-1];
-    char *path = strndup(file, n);
+    char *path = strdup(file);
     for (char *c = path; *c; c++)
         if (*c == '\\') *c = '/';
 

@@ -7,8 +7,10 @@
  * Frames are the 24-bit BMP files of a folder in file-name order, each held a number of
  * seconds (then the list starts again), scaled (nearest pixel) to the open size; without
  * a folder or without BMP files in it, a grey frame with a white sheet in the middle.
- * The folder is listed again at every open. Brightness (CAM_ProSetA prop 0) is added to the
- * frames delivered. Also: rotation and grey / black-and-white conversion of frames (rora*).
+ * The folder is listed again at every open; a file is read again at each of its turns, so
+ * a file rewritten meanwhile (a new page under the camera) shows its new content.
+ * Brightness (CAM_ProSetA prop 0) is added to the frames delivered. Also: rotation and
+ * grey / black-and-white conversion of frames (rora*).
  *
  * Environment read:
  *   SCAN_CAMERAS         number of cameras (default 2)
@@ -208,18 +210,19 @@ static void *stream(void *arg)
     size_t n = (size_t)c->w * c->h * 3, i;
     unsigned char *base = malloc(n), *out = malloc(n);
     double start = now();
-    int shown = -2;
+    long long shown = -1;
 
     while (c->running) {
         double t0 = now();
-        int idx = c->nfiles ? (int)((long long)((t0 - start) / c->seconds) % c->nfiles) : -1;
+        long long turn = (long long)((t0 - start) / c->seconds);   /* one turn per hold time */
+        int idx = c->nfiles ? (int)(turn % c->nfiles) : -1;
         unsigned char *frame = base;
         int b = c->brightness.val;
 
-        if (idx != shown) {
+        if (turn != shown && (idx >= 0 || shown < 0)) {
             if (idx < 0 || !load_scaled(c->files[idx], base, c->w, c->h))
                 blank_frame(base, c->w, c->h);
-            shown = idx;
+            shown = turn;
         }
         if (b != 0) {
             for (i = 0; i < n; i++) {

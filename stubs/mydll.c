@@ -1,7 +1,8 @@
 /* Stand-in for mydll.dll: the document camera's helper library.
  *  - the camera's key (a device): StartHidFunc; the key press is `kill -USR1 <pid>`, which
  *    sends the capture key (type 17) to the latest registered callback, from a thread;
- *  - image processing: window copy (catchData), row mirror (BitmapMirrorData);
+ *  - image processing: window copy (catchData), row mirror (BitmapMirrorData), two frames stacked
+ *    for the two-camera video (getvideoDataDouble);
  *  - bank-card reader and face SDK (devices): not present, they report "no card" / "no face".
  * Environment read: none.
  */
@@ -106,3 +107,15 @@ int FaceSDK_InitAPI(void) { return 0; }
 int FaceSDK_GetFeatrueAPIIDCard(unsigned char *fea) { return 0; }
 int SetFaceCheckImg(unsigned char *fea, char *path) { return 0; }
 int getFacefoint(int type) { return 0; }
+
+/* ---- two-camera video ---- */
+
+/* The w x h frame first above the w x h frame second (24bpp, stride 3*w) in bufo (w x 2h). */
+int getvideoDataDouble(const void *first, const void *second, int w, int h, void *bufo)
+{
+    size_t n = (size_t)w * h * 3;
+    if (!first || !second || !bufo) return -1;
+    memcpy(bufo, first, n);
+    memcpy((char *)bufo + n, second, n);
+    return 0;
+}

@@ -2,12 +2,15 @@
  * Environment input: SCAN_IDCARD = path of a UTF-8 text file of key=value lines describing the
  * card on the reader: name, sex, nation, birth, address, id, issue, start, end (dates yyyyMMdd;
  * "-", "." and "/" are dropped), photo = path of the holder's BMP photo, finger = path of the
- * fingerprint (an 8-bit 256x360 BMP, or a ready template file of 512/1024 bytes). Relative paths
- * are taken from the card file's folder. The reader is present while SCAN_IDCARD is set; a card
- * lies on it while the file can be read.
- * Like the reader, it leaves files in the program folder (the folder of this library):
- * Read_Content writes FP.dat (when finger is given), GetBmpPhotoExt writes zp.bmp (a copy of the
- * photo) and zp.jpg (a copy of the photo's ".jpg" sibling, when one exists; no conversion). */
+ * fingerprint (an 8-bit 256x360 BMP, or a ready template file of 512/1024 bytes), finger2 = path
+ * of a second fingerprint BMP (a card holds two templates). Relative paths are taken from the
+ * card file's folder. The reader is present while SCAN_IDCARD is set; a card lies on it while the
+ * file can be read.
+ * Like the reader, it leaves files in the program folder (the folder of the program's assembly,
+ * the first argument of the mono command line that is no option, as Application.StartupPath):
+ * Read_Content writes FP.dat (the templates; empty for a card without finger), GetBmpPhotoExt
+ * writes zp.bmp (a copy of the photo) and zp.jpg (a copy of the photo's ".jpg" sibling, when one
+ * exists; no conversion). */
 #define _GNU_SOURCE
 #include <dlfcn.h>
 #include <limits.h>
@@ -16,9 +19,9 @@
 #include <string.h>
 #include <strings.h>
 
-enum { NAME, SEX, NATION, BIRTH, ADDRESS, ID, ISSUE, START, END, PHOTO, FINGER, NFIELDS };
+enum { NAME, SEX, NATION, BIRTH, ADDRESS, ID, ISSUE, START, END, PHOTO, FINGER, FINGER2, NFIELDS };
 static const char *keys[NFIELDS] = { "name", "sex", "nation", "birth", "address", "id", "issue",
-                                     "start", "end", "photo", "finger" };
+                                     "start", "end", "photo", "finger", "finger2" };
 static char fields[NFIELDS][PATH_MAX];
 static int have_card;
 
@@ -46,12 +49,22 @@ static int write_all(const char *path, const void *data, long len)
     return fclose(f) == 0 && ok;
 }
 
-/* path of name in the program folder */
+/* path of name in the program folder: that of the assembly mono runs (its first argument that is
+ * no option), else that of this library */
 static void program_file(const char *name, char *out)
 {
     Dl_info info;
-    char here[PATH_MAX] = ".";
-    if (dladdr((void *)program_file, &info) && info.dli_fname && realpath(info.dli_fname, here))
+    char here[PATH_MAX] = ".", args[4096] = "";
+    FILE *f = fopen("/proc/self/cmdline", "rb");
+    size_t n = f ? fread(args, 1, sizeof args - 1, f) : 0;
+    if (f) fclose(f);
+    args[n] = 0;
+    char *a = args + strlen(args) + 1;
+    while (a < args + n && *a == '-') a += strlen(a) + 1;
+    if (a < args + n && strrchr(a, '/'))
+        snprintf(here, sizeof here, "%.*s", (int)(strrchr(a, '/') - a), a);
+    else if (a >= args + n && dladdr((void *)program_file, &info) && info.dli_fname &&
+             realpath(info.dli_fname, here))
         *strrchr(here, '/') = 0;
     snprintf(out, PATH_MAX, "%s/%s", here, name);
 }
@@ -130,23 +143,28 @@ static int make_template(const unsigned char *img, unsigned char *tpl)
     return count;
 }
 
-/* FP.dat in the program folder from the finger file: a BMP gives one template, else the file is
- * taken as templates already (its first 1024 bytes at most). */
-static void write_fp_dat(const char *finger)
+/* FP.dat in the program folder from the finger files: each BMP gives one template; another first
+ * file is taken as templates already (its first 1024 bytes at most); no finger leaves it empty. */
+static void write_fp_dat(const char *finger, const char *finger2)
 {
     char out[PATH_MAX];
-    long n;
-    unsigned char *b = read_all(finger, &n), tpl[512];
+    long n = 0, n2 = 0;
+    unsigned char *b = *finger ? read_all(finger, &n) : NULL, tpl[1024];
+    unsigned char *b2 = *finger2 ? read_all(finger2, &n2) : NULL;
     static unsigned char grey[W * H];
-    if (!b) return;
     program_file("FP.dat", out);
-    if (bmp_to_grey(b, n, grey)) {
+    if (b && bmp_to_grey(b, n, grey)) {
         make_template(grey, tpl);
-        write_all(out, tpl, sizeof tpl);
-    } else if (!(n >= 2 && b[0] == 'B' && b[1] == 'M')) {
+        int two = b2 && bmp_to_grey(b2, n2, grey);
+        if (two) make_template(grey, tpl + 512);
+        write_all(out, tpl, two ? 1024 : 512);
+    } else if (b && !(n >= 2 && b[0] == 'B' && b[1] == 'M')) {
         write_all(out, b, n > 1024 ? 1024 : n);
+    } else {
+        write_all(out, "", 0);
     }
     free(b);
+    free(b2);
 }
 
 /* ---- the reader ---- */
@@ -197,7 +215,7 @@ int Read_Content(int active)
         for (int i = 0; i < NFIELDS; i++) {
             if (strcasecmp(k, keys[i]) != 0) continue;
             char *f = fields[i];
-            if ((i == PHOTO || i == FINGER) && *v && *v != '/')
+            if ((i == PHOTO || i == FINGER || i == FINGER2) && *v && *v != '/')
                 snprintf(f, PATH_MAX, "%s%s", dir, v);
             else if (i == BIRTH || i == START || i == END) {
                 for (; *v; v++)
@@ -207,7 +225,7 @@ int Read_Content(int active)
         }
     }
     free(text);
-    if (fields[FINGER][0]) write_fp_dat(fields[FINGER]);
+    write_fp_dat(fields[FINGER], fields[FINGER2]);
     return 1;
 }
 

@@ -24,7 +24,7 @@ End Class
 ''' </summary>
 Module App
     Friend Main As Scan.Scan
-    Friend ReadOnly Frames As String = Path.Combine(Path.GetTempPath(), "scan-frames")
+    Friend ReadOnly Frames As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "frames")
 
     Sub Start()
         If Main IsNot Nothing Then Return
@@ -37,6 +37,9 @@ Module App
             page.Save(Path.Combine(Frames, "a.bmp"), Imaging.ImageFormat.Bmp)
         End Using
         Environment.SetEnvironmentVariable("SCAN_CAMERA_DIR", Frames)
+        Environment.SetEnvironmentVariable("SCAN_IDCARD", Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "card.txt"))
+        ' The cameras read the frame file again every 0.1 s, so a test can change the page.
+        Environment.SetEnvironmentVariable("SCAN_CAMERA_SECONDS", "0.1")
         Dim ready As New ManualResetEvent(False)
         Dim ui As New Thread(Sub()
                                  Main = Scan.My.MyProject.Forms.Scan
