@@ -97,7 +97,7 @@ Partial Public Class Scan
                     ' region goes to 合并拍照, and later regions are dropped.
                     If (((Not (CheckBox图像合并.Checked)) And (Not (CheckBox身份证.Checked)))) Then
                         If Config.isCheckDir = 1 Then
-                            CheckDirection(image)
+                            image = CheckDirection(image)
                         End If
                         If Config.是否黑边补白 = 1 Then
                             image = 纠边黑边补白(image)

@@ -279,7 +279,7 @@ Partial Public Class Scan
 
         '判断方向
         If Config.isCheckDir = 1 Then
-            CheckDirection(bm)
+            bm = CheckDirection(bm)
         End If
 
         ' The watermark is applied before naming, so mode 6 reads the QR code from the watermarked
@@ -527,6 +527,9 @@ Partial Public Class Scan
         'flags 是 ImageLockMode 枚举的成员，它指定如何访问该像素数据；format 是 PixelFormat 枚举的成员，
         '它指定该像素数据的格式。
         ' ReadWrite: the rows are mirrored in place, and writes through a ReadOnly lock may be dropped.
+        ' libgdiplus cannot lock an 8bpp (grey or black-and-white) photo as 24bpp, so such a photo
+        ' is mirrored in a 32bpp copy.
+        If mbmp.PixelFormat = PixelFormat.Format8bppIndexed Then mbmp = New Bitmap(mbmp)
         bmData = mbmp.LockBits(New Rectangle(0, 0, mbmp.Width, mbmp.Height), ImageLockMode.ReadWrite, PixelFormat.Format24bppRgb)
 
         'PixelFormat枚举为每个颜色数据指定格式。Format24bppRgb表明一个颜色数据用24位表示：其中red, green,
@@ -547,7 +550,7 @@ Partial Public Class Scan
         'Release the resources.
         mbmp.UnlockBits(bmData)
 
-        ' Returns the same instance it was given, not a copy.
+        ' Returns the same instance it was given (the copy for an 8bpp one).
         Return mbmp
     End Function
 

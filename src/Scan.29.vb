@@ -33,6 +33,8 @@ Partial Public Class Scan
             ' A joined photo waits until 副头处理 has made secIMG and cleared isJoinTakePhoto.
             If isGetBmp And Not isJoinTakePhoto Then
                 isGetBmp = False
+                ' The date folder of naming mode 5 is the day of the shot, also past midnight.
+                当前日期 = Format(Now, "yyyy-MM-dd")
                 取主头图像(imgptr)
                 If Config.命名方式 = 3 Then
                     BarCodeStr = GetBarCode(imgptr, 图片宽度, 图片高度)

@@ -138,7 +138,7 @@ Partial Public Class Scan
 
 
         If Config.isCheckDir = 1 Then
-            CheckDirection(bm_new)
+            bm_new = CheckDirection(bm_new)
         End If
 
         If myMainCam.isWaterMark Then

@@ -10,7 +10,7 @@ Partial Public Class Scan
     ''' </summary>
     Private Sub followUpPro()
         If Config.isCheckDir = 1 Then
-            CheckDirection(CAM1_img)
+            CAM1_img = CheckDirection(CAM1_img)
         End If
         If myMainCam.isWaterMark Then
             CAM1_img = ConfigWaterMark(CAM1_img)

@@ -122,5 +122,7 @@ int GetDirectionFromBMP(const unsigned char *f)
     free(inkT);
     if (varh >= varv)
         return dh >= 0 ? 0 : 2;
-    return dv >= 0 ? 1 : 3; /* lines starting at the top: text turned clockwise */
+    if (dv == 0)
+        return 0; /* fewer than two lines: unclear */
+    return dv > 0 ? 1 : 3; /* lines starting at the top: text turned clockwise */
 }
