@@ -224,7 +224,7 @@ Partial Public Class Scan
 
 
         If Config.isCheckDir = 1 Then
-            CheckDirection(mergeBmp)
+            mergeBmp = CheckDirection(mergeBmp)
         End If
 
         ' ConfigWaterMark returns a new bitmap that replaces mergeBmp, so it runs after the

@@ -85,7 +85,7 @@ Partial Public Class Scan
                 If Config.isCheckDir = 1 Then
                     ' This runs on the finished merge before the watermark, so both see the same
                     ' canvas.
-                    CheckDirection(bitmapMerge)
+                    bitmapMerge = CheckDirection(bitmapMerge)
                 End If
 
                 If myMainCam.isWaterMark = True Then
@@ -341,7 +341,7 @@ Partial Public Class Scan
                 g.Dispose()
 
                 If Config.isCheckDir = 1 Then
-                    CheckDirection(bitmapMerge)
+                    bitmapMerge = CheckDirection(bitmapMerge)
                 End If
 
                 If myMainCam.isWaterMark = True Then
@@ -594,7 +594,7 @@ Partial Public Class Scan
                 g.Dispose()
 
                 If Config.isCheckDir = 1 Then
-                    CheckDirection(bitmapMerge)
+                    bitmapMerge = CheckDirection(bitmapMerge)
                 End If
 
                 If myMainCam.isWaterMark = True Then
