@@ -573,8 +573,8 @@ Partial Public Class Scan
 
     Private Sub Scan_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' 123 is F12 and 13 is Enter. Setting isGetBmp requests a capture. In ID mode the key is
-        ' ignored while SFZ_out.jpg exists.
-        If e.KeyValue = 123 Or e.KeyValue = 13 Then
+        ' ignored while SFZ_out.jpg exists, and during a rename the key belongs to the label editor.
+        If (e.KeyValue = 123 Or e.KeyValue = 13) And Not ListView1.LabelEdit Then
             If JoinInMainCam = 1 Then
                 SuitableSize()
             End If
@@ -587,7 +587,17 @@ Partial Public Class Scan
                     CheckBox自动纠偏.Checked = True
                 End If
             End If
-            CheckNameRule()
+            If Not CheckNameRule() Then
+                If ComboBox语言.SelectedIndex = 0 Then MsgBox("自定义命名时,前缀或者后缀输入不能为空")
+                If ComboBox语言.SelectedIndex = 1 Then MsgBox("自定義命名時,前綴或者後綴輸入不能為空")
+                If ComboBox语言.SelectedIndex = 2 Then MsgBox("Prefix or suffix input can not be empty")
+                If ComboBox语言.SelectedIndex = 3 Then MsgBox("カスタム名前の場合、プレフィックスまたは拡張子入力は空にできません。")
+                If ComboBox语言.SelectedIndex = 4 Then MsgBox("L'entrée du préfixe ou du suffixe ne peut pas être vide lors de la personnalisation du nom")
+                If ComboBox语言.SelectedIndex = 5 Then MsgBox("Beim Anpassen eines Namens kann der Präfix- oder Suffix-Eingang nicht leer sein")
+                If ComboBox语言.SelectedIndex = 6 Then MsgBox("Prefisso o suffisso non può essere vuoto")
+                If ComboBox语言.SelectedIndex = 7 Then MsgBox("La entrada de prefijo o sufijo no puede estar vacía")
+                Exit Sub
+            End If
             If isWiseShoot = False Then
                 If JoinInMainCam <> 0 And isOpenSecCam Then
                     isJoinTakePhoto = True
@@ -613,6 +623,8 @@ Partial Public Class Scan
 
         ProcessCount = 0
         For Each proc As Process In Process.GetProcesses()
+            ' A process that ends before its name is read is none of these three.
+            Try
             If proc.ProcessName = "SyvolioScan_Window_2010" Then
                 ProcessCount = ProcessCount + 1
             End If
@@ -622,15 +634,20 @@ Partial Public Class Scan
             If proc.ProcessName = "SyvolioShow" Then
                 proc.CloseMainWindow()
             End If
+            Catch ex As InvalidOperationException
+            End Try
         Next
         If ProcessCount > 1 Then
             ' With two or more copies running, one copy is killed. Enumeration order decides which
             ' one, and it can be the current process.
             For Each proc As Process In Process.GetProcesses()
+                Try
                 If proc.ProcessName = "SyvolioScan_Window_2010" Then
                     proc.Kill()
                     Exit For
                 End If
+                Catch ex As InvalidOperationException
+                End Try
             Next
         End If
 

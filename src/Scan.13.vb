@@ -510,8 +510,11 @@ Partial Public Class Scan
         PrintPreviewDialog1.PrintPreviewControl.Zoom = 1
         PrintPreviewDialog1.WindowState = FormWindowState.Normal
         ' Mono's preview leaves its own print controller on the document: the one before it is put
-        ' back, so that printing goes to the printer.
+        ' back, so that printing goes to the printer. The preview takes the document's controller
+        ' as its own when it is one with a status dialog, as the print dialog leaves it, and would
+        ' print: it starts from a plain one.
         Dim pc As Printing.PrintController = PrintDocument1.PrintController
+        PrintDocument1.PrintController = New Printing.StandardPrintController()
         If PrintPreviewDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             PrintDocument1.PrintController = pc
             PrintDocument1.Print()

@@ -479,6 +479,8 @@ Partial Public Class Scan
                 TryCast(SI, IDisposable).Dispose()
             End If
         End Try
+        ' Labels are edited only here; ListView1_AfterLabelEdit switches editing off again.
+        ListView1.LabelEdit = True
         ListView1.SelectedItems(0).BeginEdit()
 
     End Sub

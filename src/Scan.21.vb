@@ -17,12 +17,11 @@ Partial Public Class Scan
         pdfPathList.Clear()
         Dim Type As String = ""
         For Each aa In ListView1.SelectedItems
-            ' The type comes from the last three characters of the displayed text, lowercased.
-            ' Only bmp, jpg, png and tif endings qualify, so a name ending in jpeg or tiff does
-            ' not.
-            Type = Microsoft.VisualBasic.Right(aa.Text, 3)
+            ' The type is taken after the last "." of the displayed text, lowercased. Only bmp, jpg,
+            ' png, tif and tiff qualify.
+            Type = Mid(aa.Text, InStrRev(aa.Text, ".") + 1)
             Type = Type.ToLower()
-            If Type = "bmp" Or Type = "jpg" Or Type = "png" Or Type = "tif" Then
+            If Type = "bmp" Or Type = "jpg" Or Type = "png" Or Type = "tif" Or Type = "tiff" Then
                 pdfPathList.Add(aa.Name)
             End If
         Next

@@ -947,6 +947,8 @@ Partial Public Class Scan
             Me.mergeCount = 2
             Me.CheckBoxFour.Checked = False
         End If
+        ' A new page count starts a new series (this handler runs whichever of the two is clicked).
+        takePhotoCount = 0
 
     End Sub
 
@@ -1028,6 +1030,10 @@ Partial Public Class Scan
             If thePdfCount > 0 Then
                 path = multiPDFpath
                 byteArr = Encoding.GetEncoding("gb2312").GetBytes(path)
+                pdf_init()
+                For i As Integer = 0 To thePdfCount - 1
+                    pdf_addPage(Encoding.GetEncoding("gb2312").GetBytes(Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\pdf" & i & ".jpg"))
+                Next
                 pdf_save(byteArr)
                 Me.PdfEncrypt(multiPDFpath)
             End If

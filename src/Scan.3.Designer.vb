@@ -271,7 +271,6 @@ Partial Class Scan
         Me.ListView1.BackColor = System.Drawing.Color.FromArgb(CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(250, Byte), Integer))
         Me.ListView1.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.ListView1.ContextMenuStrip = Me.ContextMenuStrip1
-        Me.ListView1.LabelEdit = True
         Me.ListView1.LargeImageList = Me.ImageList1
         Me.ListView1.Location = New System.Drawing.Point(3, 36)
         Me.ListView1.Name = "ListView1"

@@ -522,11 +522,11 @@ Partial Public Class Scan
 
         For Each item In ListView1.SelectedItems
             ' 文件后缀
-            fileExt = Strings.Right(item.Text, 3)
+            fileExt = Mid(item.Text, InStrRev(item.Text, ".") + 1)
             fileExt = fileExt.ToLower()
 
             ' GIF is accepted for TIFF but not for PDF.
-            If (fileExt = "bmp" Or fileExt = "jpg" Or fileExt = "png" Or fileExt = "tif") Then
+            If (fileExt = "bmp" Or fileExt = "jpg" Or fileExt = "png" Or fileExt = "tif" Or fileExt = "tiff") Then
 
             Else
                 Continue For
@@ -588,10 +588,10 @@ Partial Public Class Scan
         Dim fileExt As String = ""
         For Each item In ListView1.SelectedItems
 
-            fileExt = Strings.Right(item.Text, 3)
+            fileExt = Mid(item.Text, InStrRev(item.Text, ".") + 1)
             fileExt = fileExt.ToLower()
 
-            If (fileExt = "bmp" Or fileExt = "jpg" Or fileExt = "png" Or fileExt = "tif" Or fileExt = "gif") Then
+            If (fileExt = "bmp" Or fileExt = "jpg" Or fileExt = "png" Or fileExt = "tif" Or fileExt = "tiff" Or fileExt = "gif") Then
 
             Else
                 Continue For

@@ -310,6 +310,7 @@ Partial Public Class Scan
         ' and the item text is set below from the name without it.
         newFilenName = Replace(e.Label, vbLf, "")
         e.CancelEdit = True
+        ListView1.LabelEdit = False
         ' Label is Nothing when the edit is cancelled or the text is left unchanged.
         If newFilenName Is Nothing OrElse newFilenName = ListView1.Items(e.Item).Text Then
             Exit Sub
@@ -459,9 +460,10 @@ Partial Public Class Scan
             ' holds the full pdf path for opening later. Every call, including the first, appends
             ' one page.
             If thePdfCount = 0 Then
+                ' With file type pdf and the material kept, the first photo's own PDF has its name.
+                If ComboBox文件类型.SelectedIndex = 3 And CheckBox保留素材.Checked Then namestr = namestr & "_multi"
                 multiPDFpath = Me.TextBox文件目录.Text + "\" + namestr + ".pdf"
                 Dim y7 As Byte() = System.Text.Encoding.GetEncoding("gb2312").GetBytes(Me.TextBox文件目录.Text + "\" + namestr + ".pdf")
-                pdf_init()
                 ' A thumbnail failure is swallowed so that the page is still written to the PDF.
                 Try
                     Dim newBmp_3 As Bitmap = GenThumbnail(bm)
@@ -474,9 +476,10 @@ Partial Public Class Scan
                 End Try
             End If
             Dim tmp_file_name As String
-            ' Every page is written to this same JPEG file before it is handed to pdf_addPage. The
-            ' next page overwrites it.
-            tmp_file_name = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\pdf.jpg"
+            ' Every page is written to a JPEG file of its own (pdf0.jpg, pdf1.jpg, ...). The pages go
+            ' into the PDF when the run stops: a single-page PDF saved meanwhile restarts the one
+            ' document of the PDF writer.
+            tmp_file_name = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\pdf" & thePdfCount & ".jpg"
             Dim myEncoderParameters = New EncoderParameters()
             myEncoderParameters.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, Config.图像质量)
             Dim codecs As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
@@ -488,9 +491,6 @@ Partial Public Class Scan
             Next
             bm.SetResolution(Config.XDPI, Config.YDPI)
             bm.Save(tmp_file_name, jgpEncoder, myEncoderParameters)
-            ' The native PDF functions take gb2312-encoded path bytes.
-            Dim y1 As Byte() = System.Text.Encoding.GetEncoding("gb2312").GetBytes(tmp_file_name)
-            pdf_addPage(y1)
             thePdfCount = thePdfCount + 1
             Label12.Text = thePdfCount
         End If

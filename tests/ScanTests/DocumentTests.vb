@@ -20,7 +20,7 @@ Public Class DocumentTests
     ''' dialog and InputPassword get reply, anything else (message boxes) is closed. Returns the
     ''' kinds of window shown.
     ''' </summary>
-    Private Shared Function Answering(ByVal act As Action, Optional ByVal reply As String = "") As List(Of String)
+    Friend Shared Function Answering(ByVal act As Action, Optional ByVal reply As String = "") As List(Of String)
         Dim shown As New List(Of String)
         Dim busy = True
         Dim answer As Action = Sub()
@@ -150,7 +150,7 @@ Public Class DocumentTests
     Public Sub PdfHasOnePagePerImageInListOrderAndTifIsWritten()
         Start()
         ' List order green, red, blue: the pages follow it, not the file names.
-        Dim files = {Picture("j12b.png", Color.Lime), Picture("j12a.jpg", Color.Red), Picture("j12c.bmp", Color.Blue)}
+        Dim files = {Picture("j12b.tiff", Color.Lime), Picture("j12a.jpg", Color.Red), Picture("j12c.bmp", Color.Blue)}
         Load(files)
         ' The first image opens the TIFF. libgdiplus has no Image.SaveAdd, so the others are missing.
         SelectOnly(files)
@@ -175,26 +175,39 @@ Public Class DocumentTests
         Assert.Equal({"MessageBoxForm", "MessageBoxForm"}, shown)
     End Sub
 
-    <Fact>
-    Public Sub MultiPagePdfCollectsThePhotosTakenWhileOn()
+    ''' <summary>
+    ''' Takes the photos during one multi-page PDF run, with the file type (index) and 保留素材 given,
+    ''' waiting for each in the list, and returns the PDFs written.
+    ''' </summary>
+    Private Shared Function MultiPageRun(ByVal type As Integer, ByVal kept As Boolean, ByVal photos As Integer) As String()
         Start()
         Assert.True(WaitFor(Function() Main.xxptr <> IntPtr.Zero), "no frame")
         Dim keep = OnUi(Function() Main.CheckBox保留素材.Checked)
-        Dim pdf = Written(".pdf", Sub()
-                                      OnUi(Sub()
-                                               Main.CheckBoxPDFName.Checked = False
-                                               Main.CheckBox保留素材.Checked = False
-                                               Main.CheckBox多页PDF.Checked = True
-                                           End Sub)
-                                      For Each page In {"1", "2"}
-                                          OnUi(Sub() Main.Button主头拍照.PerformClick())
-                                          Assert.True(WaitFor(Function() Main.Label12.Text = page), "page " & page)
-                                      Next
-                                      OnUi(Sub()
-                                               Main.CheckBox多页PDF.Checked = False
-                                               Main.CheckBox保留素材.Checked = keep
-                                           End Sub)
-                                  End Sub)
+        Return Written(".pdf", Sub()
+                                   OnUi(Sub()
+                                            Main.CheckBoxPDFName.Checked = False
+                                            Main.ComboBox文件类型.SelectedIndex = type
+                                            Main.CheckBox保留素材.Checked = kept
+                                            Main.CheckBox多页PDF.Checked = True
+                                        End Sub)
+                                   For page = 1 To photos
+                                       Dim count As Integer = OnUi(Function() Main.ListView1.Items.Count)
+                                       Dim added As Integer = If(page = 1, 1, 0) + If(kept, 1, 0)
+                                       Dim n = page
+                                       OnUi(Sub() Main.Button主头拍照.PerformClick())
+                                       Assert.True(WaitFor(Function() Main.Label12.Text = CStr(n) And Main.ListView1.Items.Count >= count + added), "page " & n)
+                                   Next
+                                   OnUi(Sub()
+                                            Main.CheckBox多页PDF.Checked = False
+                                            Main.CheckBox保留素材.Checked = keep
+                                            Main.ComboBox文件类型.SelectedIndex = 1
+                                        End Sub)
+                               End Sub)
+    End Function
+
+    <Fact>
+    Public Sub MultiPagePdfCollectsThePhotosTakenWhileOn()
+        Dim pdf = MultiPageRun(1, False, 2)
         Assert.Single(pdf)
         Assert.Equal(2, Pages(pdf(0)))
         Assert.Contains(pdf(0), Names().Select(Function(n) n.Replace("\", "/")))
@@ -207,6 +220,11 @@ Public Class DocumentTests
         OnUi(Sub() Main.CheckBoxPDF加密.Checked = False)
         Assert.Empty(shown)
         Assert.Equal(2, Pages(pdf(0)))
+    End Sub
+
+    <Fact>
+    Public Sub MultiPagePdfAndTheKeptPdfPhotosEachHoldTheirPages()
+        Assert.Equal({1, 1, 1, 3}, MultiPageRun(3, True, 3).Select(Function(f) Pages(f)).OrderBy(Function(n) n))
     End Sub
 
     <Fact>
@@ -231,7 +249,7 @@ Public Class DocumentTests
     <Fact>
     Public Sub ManualMergeStacksOrPlacesSideBySideWithTheGap()
         Start()
-        Dim a = Picture("j15a.png", Color.Red, 300, 400), b = Picture("j15b.bmp", Color.Blue, 200, 100)
+        Dim a = Picture("j15a.png", Color.Red, 300, 400), b = Picture("j15b.tiff", Color.Blue, 200, 100)
         Load(a, b)
         OnUi(Sub()
                  Main.TabControl1.SelectedTab = Main.TabPage3
@@ -242,7 +260,7 @@ Public Class DocumentTests
         Dim merge = Function(sideBySide As Boolean, xy As Integer()) As String
                         OnUi(Sub() If sideBySide Then Main.RadioButton7.Checked = True Else Main.RadioButton6.Checked = True)
                         SelectOnly(a, b)
-                        Dim file = Written(".png", Sub() OnUi(Sub() Main.Button手动合并.PerformClick()))(0)
+                        Dim file = Written(".png", Sub() Answering(Sub() Main.Button手动合并.PerformClick()))(0)
                         Using img = Image.FromFile(file)
                             Return img.Width & "x" & img.Height & " " & String.Concat(Enumerable.Range(0, xy.Length \ 2).Select(Function(i) Hue(file, xy(2 * i), xy(2 * i + 1))))
                         End Using

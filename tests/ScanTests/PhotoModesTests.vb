@@ -293,8 +293,14 @@ Public Class PhotoModesTests
         OnUi(Sub()
                  Main.TextBox命名.Text = "IMG"
                  Main.TextBox后缀.Text = ""
-                 Main.RadioButton2.Checked = True
              End Sub)
+        ' Without the suffix F12 is refused, as the photo button is: a message and no file.
+        Dim before = Directory.GetFiles(Saved(""), "*", SearchOption.AllDirectories)
+        Dim shown = DocumentTests.Answering(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main, {New KeyEventArgs(Keys.F12)}))
+        Threading.Thread.Sleep(1000)
+        Assert.Equal({"MessageBoxForm"}, shown)
+        Assert.Equal(before, Directory.GetFiles(Saved(""), "*", SearchOption.AllDirectories))
+        OnUi(Sub() Main.RadioButton2.Checked = True)
         ' the suffix is needed by the custom rule only
         Assert.Matches("^\d{16}\.jpg$", Capture().Single())
         OnUi(Sub() Main.RadioButton3.Checked = True)

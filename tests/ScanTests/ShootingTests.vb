@@ -34,11 +34,18 @@ Public Class ShootingTests
             OnUi(Sub()
                      Main.ComboBox文件类型.SelectedIndex = 1
                      Main.CheckBox图像合并.Checked = True
-                     Main.CheckBoxTwo.Checked = True
+                     Main.CheckBoxFour.Checked = True
                      Main.CheckBox水平.Checked = True
-                     Main.Button主头拍照.PerformClick()
                  End Sub)
-            Assert.True(WaitFor(Function() Scan.My.MyProject.Forms.ImagesJoin.Label1.Text = "1"), "first shot not taken")
+            Dim take = Sub(shot As String)
+                           OnUi(Sub() Main.Button主头拍照.PerformClick())
+                           Assert.True(WaitFor(Function() Scan.My.MyProject.Forms.ImagesJoin.Label1.Text = shot), "shot " & shot & " not taken")
+                       End Sub
+            ' Two shots of four, then two pages chosen: the next shot starts a series of two.
+            take("1")
+            take("2")
+            OnUi(Sub() Main.CheckBoxTwo.Checked = True)
+            take("1")
             Using merged = SecondaryTests.Shoot(Main.Button主头拍照)
                 Assert.Equal(New Size(2 * 2592, 1944), merged.Size)
             End Using
