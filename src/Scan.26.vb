@@ -1032,7 +1032,7 @@ Partial Public Class Scan
                 byteArr = Encoding.GetEncoding("gb2312").GetBytes(path)
                 pdf_init()
                 For i As Integer = 0 To thePdfCount - 1
-                    pdf_addPage(Encoding.GetEncoding("gb2312").GetBytes(Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\pdf" & i & ".jpg"))
+                    pdf_addPage(Encoding.GetEncoding("gb2312").GetBytes(多页PDF页文件(i)))
                 Next
                 pdf_save(byteArr)
                 Me.PdfEncrypt(multiPDFpath)

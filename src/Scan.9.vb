@@ -450,6 +450,11 @@ Partial Public Class Scan
         End If
     End Sub
 
+    ''' <summary>The JPEG file that holds page i (from 0) of a multi-page PDF run until it stops.</summary>
+    Private Function 多页PDF页文件(ByVal i As Integer) As String
+        Return System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\pdf" & i & ".jpg"
+    End Function
+
     Public Sub multiPDFpPro(ByVal namestr As String, bm As Bitmap)
         ' When CheckBoxPDFName is checked, pdfNameStr replaces the name passed in.
         If Me.CheckBoxPDFName.Checked = True Then
@@ -476,10 +481,9 @@ Partial Public Class Scan
                 End Try
             End If
             Dim tmp_file_name As String
-            ' Every page is written to a JPEG file of its own (pdf0.jpg, pdf1.jpg, ...). The pages go
-            ' into the PDF when the run stops: a single-page PDF saved meanwhile restarts the one
-            ' document of the PDF writer.
-            tmp_file_name = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\pdf" & thePdfCount & ".jpg"
+            ' Every page is written to a JPEG file of its own. The pages go into the PDF when the run
+            ' stops: a single-page PDF saved meanwhile restarts the one document of the PDF writer.
+            tmp_file_name = 多页PDF页文件(thePdfCount)
             Dim myEncoderParameters = New EncoderParameters()
             myEncoderParameters.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, Config.图像质量)
             Dim codecs As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
