@@ -391,6 +391,7 @@ Public Class FaceCheck
 
                 ' Every entry below icMessageNum comes from the card branch of GetFaceBmp, which
                 ' is a success path. That is why "成功" is written unconditionally.
+                Dim patriarch As HSSFPatriarch = sheet.CreateDrawingPatriarch()
                 For i = 0 To icMessageNum - 1
                     Math.Max(Threading.Interlocked.Increment(rowIndex), rowIndex - 1)
                     row = sheet.CreateRow(rowIndex)
@@ -483,7 +484,6 @@ Public Class FaceCheck
                     ' enough to show the pictures.
                     row.Height = 28 * 64
 
-                    Dim patriarch As HSSFPatriarch = sheet.CreateDrawingPatriarch()
                     Dim byteArray() As Byte = File.ReadAllBytes(icMessage(i).ICzqjpg)
                     Dim pictureIdx As Integer = workbook.AddPicture(byteArray, PictureType.JPEG)
                     ' Each picture fills exactly one cell: the card photo goes in column 13 and
@@ -796,7 +796,7 @@ Public Class FaceCheck
     ''' face image used below is present whenever this passes.
     ''' </summary>
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        If isSuccess = False Then
+        If isSuccess = False OrElse LocalCheck Then
             MsgBox("人脸核验成功之后,才能导出文件!")
             Return
         End If
