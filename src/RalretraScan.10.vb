@@ -22,11 +22,11 @@ Partial Public Class RalretraScan
             Dim Info As System.Drawing.Imaging.ImageCodecInfo = getCodecForstring()
             If pathList.Count() = 1 Then
 
-                Dim bitmap0 As Bitmap
-                bitmap0 = Image.FromFile(CType(pathList(0), String))
+                Using bitmap0 As Bitmap = Image.FromFile(CType(pathList(0), String))
                 Dim blen As EncoderParameters = New EncoderParameters(1)
                 blen.Param(0) = New EncoderParameter(Encoder.Compression, 2)
                 bitmap0.Save(location, Info, blen)
+                End Using
 
             Else
                 If pathList.Count() > 1 Then
@@ -36,24 +36,25 @@ Partial Public Class RalretraScan
                     parameters.Param(1) = New EncoderParameter(Encoder.Compression, 2)
                     Dim pages As Integer
 
-                    Dim bitmap0 As Bitmap
-                    bitmap0 = Image.FromFile(CType(pathList(0), String))
+                    Using bitmap0 As Bitmap = Image.FromFile(CType(pathList(0), String))
                     ' The first page must be saved with the multi-frame parameters before any
                     ' SaveAdd call, because every later page is appended to bitmap0.
                     bitmap0.Save(location, Info, parameters)
                     pages = pathList.Count() - 1
                     lp = 1
                     While lp <= pages
-                        parameters.Param(0) = New EncoderParameter(Encoder.SaveFlag, 18)
-                        parameters.Param(1) = New EncoderParameter(Encoder.SaveFlag, 23)
-                        Dim bitmapN As Bitmap = Image.FromFile(CType(pathList(lp), String))
+                        parameters.Param(0) = New EncoderParameter(Encoder.SaveFlag, 23)
+                        parameters.Param(1) = New EncoderParameter(Encoder.Compression, 2)
+                        Using bitmapN As Bitmap = Image.FromFile(CType(pathList(lp), String))
                         bitmap0.SaveAdd(bitmapN, parameters)
+                        End Using
                         lp = lp + 1
                     End While
                     ' This SaveAdd without an image must run last. No page can be appended after
                     ' it.
                     parameters.Param(0) = New EncoderParameter(Encoder.SaveFlag, 20)
                     bitmap0.SaveAdd(parameters)
+                    End Using
 
                 End If
             End If
@@ -543,10 +544,11 @@ Partial Public Class RalretraScan
                     Dim camIdBytes(7) As Byte
                     Dim basebuffer(2048) As Byte
                     For i = 0 To realCamAllCnt - 1
+                        Array.Clear(basebuffer, 0, basebuffer.Length)
                         CAMAPI_CameraName(i, basebuffer, 2048)
 
                         cameraNameStr = ""
-                        cameraNameStr = System.Text.Encoding.GetEncoding("gb2312").GetString(basebuffer)
+                        cameraNameStr = System.Text.Encoding.GetEncoding("gb2312").GetString(basebuffer).TrimEnd(ChrW(0))
 
 
                         ComboBox主摄像头.Items.Add(cameraNameStr)

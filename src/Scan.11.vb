@@ -523,8 +523,8 @@ Partial Public Class Scan
                 ii = 1
 
                 Do While (ii <= ist)
-                    encoderparameters.Param(0) = New EncoderParameter(Encoder.SaveFlag, CType(EncoderValue.MultiFrame, Int64))
-                    encoderparameters.Param(1) = New EncoderParameter(Encoder.SaveFlag, CType(EncoderValue.FrameDimensionPage, Int64))
+                    encoderparameters.Param(0) = New EncoderParameter(Encoder.SaveFlag, CType(EncoderValue.FrameDimensionPage, Int64))
+                    encoderparameters.Param(1) = New EncoderParameter(Encoder.Compression, CType(EncoderValue.CompressionLZW, Int64))
                     Dim bmm As Bitmap
 
                     bmm = CType(Image.FromFile(pathList(ii)), Bitmap)
