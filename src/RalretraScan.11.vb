@@ -104,7 +104,7 @@ Partial Public Class RalretraScan
 
                         mySecCam.width = sImgWidth(iRealIndex)
                         mySecCam.height = sImgHeight(iRealIndex)
-                        OpenCamera2(mySecCam.id, myMainCam.videoMode, mySecCam.width, mySecCam.height)
+                        OpenCamera2(mySecCam.id, mySecCam.videoMode, mySecCam.width, mySecCam.height)
                         ComboBox副头分辨率.SelectedIndex = iRealIndex
                         ' Leaves before Panel10.Invalidate. The counter is already 2, so the next
                         ' tick still takes the stop branch.
@@ -620,6 +620,7 @@ label_01:
         ' throws.
         Dim mykey As RegistryKey = HKCU.OpenSubKey("ljbpathconfig", True)
         mykey.SetValue("savepath", TextBox文件目录.Text)
+        mykey.Close()
         Return (True)
     End Function
     Private Sub ZoomIn()

@@ -584,6 +584,7 @@ Partial Public Class Scan
         ' must already exist under HKEY_CURRENT_USER.
         systemnew = system.OpenSubKey("ljbpathconfig", True)
         systemnew.SetValue("savepath", TextBox文件目录.Text)
+        systemnew.Close()
         Return True
     End Function
 
