@@ -50,14 +50,14 @@ Partial Public Class RalretraScan
                     Dim PICpath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) + "\tempxx.jpg"
                     Dim fs As New System.IO.FileStream(listPaths(idx), System.IO.FileMode.Open, System.IO.FileAccess.Read)
                     Dim img As Bitmap = Bitmap.FromStream(fs, False)
-                    fs.Flush()
-                    fs.Close()
                     Dim img1 As New Bitmap(img.Width, img.Height) '定位图片放置的大小   
                     Using g As Graphics = Graphics.FromImage(img1)
                         ' Drawing with an explicit width and height copies pixels 1:1 whatever the
                         ' source DPI. The new 32bpp bitmap also removes indexed or other source
                         ' pixel formats before encoding.
                         g.DrawImage(img, 0, 0, img.Width, img.Height)
+                        fs.Flush()
+                        fs.Close()
                         ' 调用 Save 时，传给它要使用的 JPEG 编码器的 Clsid  
                         Dim myJpgEncoder As ImageCodecInfo = Nothing
 
@@ -207,15 +207,17 @@ Partial Public Class RalretraScan
         If Me.ListView1.SelectedItems.Count < 1 Then Exit Sub
         System.Windows.Forms.Clipboard.SetDataObject(DBNull.Value)
         Dim item As ListViewItem
+        Dim FileName As Array = Array.CreateInstance(System.Type.GetType("System.String"), Me.ListView1.SelectedItems.Count)
+        Dim idx As Integer = 0
 
         For Each item In Me.ListView1.SelectedItems
 
-            ' "FileNameW" with a one-element string array lets a file manager paste the file
-            ' itself. item.Name holds the full saved path.
-            Dim FileName As Array = Array.CreateInstance(System.Type.GetType("System.String"), 1)
-            FileName.SetValue(item.Name, 0)
-            System.Windows.Forms.Clipboard.SetDataObject(New System.Windows.Forms.DataObject("FileNameW", FileName), True)
+            ' A file drop list of the selected paths lets a file manager paste the files
+            ' themselves. item.Name holds the full saved path.
+            FileName.SetValue(item.Name, idx)
+            idx += 1
         Next item
+        System.Windows.Forms.Clipboard.SetDataObject(New System.Windows.Forms.DataObject(System.Windows.Forms.DataFormats.FileDrop, FileName), True)
     End Sub
 
     Private Sub 副头处理(ByVal imgptr As IntPtr, ByVal size As Integer)
@@ -280,7 +282,9 @@ Partial Public Class RalretraScan
             newTIPic.Start()
         End If
         If Not bmp Is Nothing Then
-            Panel10.CreateGraphics.DrawImage(bmp, 0, 0, Panel10.Width, Panel10.Height)
+            Using pg As Graphics = Panel10.CreateGraphics
+                pg.DrawImage(bmp, 0, 0, Panel10.Width, Panel10.Height)
+            End Using
             bmp.Dispose()
             bmp = Nothing
         End If
@@ -385,6 +389,7 @@ Partial Public Class RalretraScan
                 ElseIf ComboBox语言.SelectedIndex = 2 Then
                     MsgBox("Failed to take a picture, the picture already exists!")
                 End If
+                CAM2_img.Dispose()
                 Exit Sub
             End If
 
@@ -402,6 +407,7 @@ Partial Public Class RalretraScan
                 ElseIf ComboBox语言.SelectedIndex = 2 Then
                     MsgBox("Failed to take a picture, the picture already exists!")
                 End If
+                CAM2_img.Dispose()
                 Exit Sub
             End If
             CAM2_img.SetResolution(Config.XDPI, Config.YDPI)
@@ -419,6 +425,7 @@ Partial Public Class RalretraScan
                 ElseIf ComboBox语言.SelectedIndex = 2 Then
                     MsgBox("Failed to take a picture, the picture already exists!")
                 End If
+                CAM2_img.Dispose()
                 Exit Sub
             End If
 
@@ -437,6 +444,7 @@ Partial Public Class RalretraScan
                 ElseIf ComboBox语言.SelectedIndex = 2 Then
                     MsgBox("Failed to take a picture, the picture already exists!")
                 End If
+                CAM2_img.Dispose()
                 Exit Sub
             End If
             导出PDF函数(PicPath, CAM2_img)
@@ -454,6 +462,7 @@ Partial Public Class RalretraScan
                 ElseIf ComboBox语言.SelectedIndex = 2 Then
                     MsgBox("Failed to take a picture, the picture already exists!")
                 End If
+                CAM2_img.Dispose()
                 Exit Sub
             End If
             CAM2_img.SetResolution(Config.XDPI, Config.YDPI)
@@ -471,6 +480,7 @@ Partial Public Class RalretraScan
                 ElseIf ComboBox语言.SelectedIndex = 2 Then
                     MsgBox("Failed to take a picture, the picture already exists!")
                 End If
+                CAM2_img.Dispose()
                 Exit Sub
             End If
             CAM2_img.SetResolution(Config.XDPI, Config.YDPI)

@@ -47,8 +47,6 @@ Partial Public Class Scan
                     Dim fs As FileStream
                     fs = New FileStream(listPaths(i), FileMode.Open, FileAccess.Read)
                     bm = Bitmap.FromStream(fs, False)
-                    fs.Flush()
-                    fs.Close()
                     ' Drawing into a fresh Bitmap gives a 32bpp ARGB copy, so any source pixel
                     ' format, including indexed greyscale, can be written with the JPEG encoder.
                     bm201 = New Bitmap(bm.Width, bm.Height)
@@ -76,6 +74,8 @@ Partial Public Class Scan
                     System.IO.File.Delete(tempFilename)
                     bm201.Dispose()
                     bm.Dispose()
+                    fs.Flush()
+                    fs.Close()
                 Else
                     Dim pdfnamebuf1() As Byte = System.Text.Encoding.GetEncoding("gb2312").GetBytes(listPaths(i))
                     pdf_addPage(pdfnamebuf1)
@@ -133,8 +133,6 @@ Partial Public Class Scan
                     Dim fs As FileStream
                     fs = New FileStream(listPaths(i), FileMode.Open, FileAccess.Read)
                     bm = Bitmap.FromStream(fs, False)
-                    fs.Flush()
-                    fs.Close()
                     bm201 = New Bitmap(bm.Width, bm.Height)
                     Using g As Graphics = Graphics.FromImage(bm201)
                         g.DrawImage(bm, 0, 0, bm.Width, bm.Height)
@@ -158,6 +156,8 @@ Partial Public Class Scan
                     System.IO.File.Delete(tempFilename)
                     bm201.Dispose()
                     bm.Dispose()
+                    fs.Flush()
+                    fs.Close()
                 Else
                     Dim pdfnamebuf1() As Byte = System.Text.Encoding.GetEncoding("gb2312").GetBytes(listPaths(i))
                     pdf_addPage(pdfnamebuf1)
@@ -269,7 +269,9 @@ Partial Public Class Scan
         If (Not bmp1 Is Nothing) Then
             ' The preview is scaled to the panel size on every frame. It is not kept, so it
             ' disappears when the panel repaints.
-            Panel10.CreateGraphics().DrawImage(bmp1, 0, 0, Panel10.Width, Panel10.Height)
+            Using pg As Graphics = Panel10.CreateGraphics()
+                pg.DrawImage(bmp1, 0, 0, Panel10.Width, Panel10.Height)
+            End Using
             bmp1.Dispose()
             bmp1 = Nothing
         End If
