@@ -230,18 +230,16 @@ Partial Public Class RalretraScan
                         If rotate_map IsNot Nothing Then
                             ' The resolution is set before the PDF and file saves, so the stored
                             ' DPI follows the override above.
-                            rotate_map.SetResolution(x_dpi, x_dpi)     '2020.05.14
+                            rotate_map.SetResolution(x_dpi, y_dpi)     '2020.05.14
                         End If
                         ' This runs for every file type, before the per-type save below.
                         multiPDFpPro(fname, rotate_map)      '处理普通PDF,2019.01.26
-                        ' Combined-PDF mode without keeping the source ends the whole capture
-                        ' here. Nothing is listed, UpdateSuffix is not called and the pVal reset
-                        ' at the end is skipped.
+                        ' Combined-PDF mode without keeping the source ends this region here.
+                        ' Nothing is listed, the suffix stays and the next region follows.
                         If CheckBox保留素材.Checked = False And multiPDFCombine Then
                             rotate_map.Dispose()
                             extra_map.Dispose()
-                            CAM1_img.Dispose()
-                            Exit Sub
+                            Continue For
                         End If
 
                         '进行其他格式的保存,用户自己定义的图片命名
@@ -279,6 +277,9 @@ Partial Public Class RalretraScan
                                     End If
                                     ' This leaves the method, so the remaining regions,
                                     ' UpdateSuffix and the pVal reset are all skipped.
+                                    rotate_map.Dispose()
+                                    extra_map.Dispose()
+                                    CAM1_img.Dispose()
                                     Exit Sub
                                 Else
                                     rotate_map.Save(fpath, jgpEncoder, myEncoderParameters)
@@ -299,14 +300,21 @@ Partial Public Class RalretraScan
                                 ElseIf ComboBox语言.SelectedIndex = 2 Then
                                     MsgBox("Failed to take a picture, the picture already exists!")
                                 End If
+                                rotate_map.Dispose()
+                                extra_map.Dispose()
+                                CAM1_img.Dispose()
                                 Exit Sub
                             Else
 
-                                ' A failed save is ignored. The item is still listed with this
-                                ' fpath.
+                                ' A failed save is reported and this region is skipped without
+                                ' being listed.
                                 Try
                                     rotate_map.Save(fpath, Imaging.ImageFormat.Bmp)
                                 Catch ex As Exception
+                                    MsgBox(ex.Message)
+                                    rotate_map.Dispose()
+                                    extra_map.Dispose()
+                                    Continue For
                                 End Try
                             End If
                             '''''''''''3'''''''''''''''''''''''''''
@@ -323,12 +331,19 @@ Partial Public Class RalretraScan
                                 ElseIf ComboBox语言.SelectedIndex = 2 Then
                                     MsgBox("Failed to take a picture, the picture already exists!")
                                 End If
+                                rotate_map.Dispose()
+                                extra_map.Dispose()
+                                CAM1_img.Dispose()
                                 Exit Sub
                             Else
 
                                 Try
                                     rotate_map.Save(fpath, Imaging.ImageFormat.Tiff)
                                 Catch ex As Exception
+                                    MsgBox(ex.Message)
+                                    rotate_map.Dispose()
+                                    extra_map.Dispose()
+                                    Continue For
                                 End Try
                             End If
                             '''''''''''4'''''''''''''''''''''''''''
@@ -352,12 +367,19 @@ Partial Public Class RalretraScan
                                 ElseIf ComboBox语言.SelectedIndex = 2 Then
                                     MsgBox("Failed to take a picture, the picture already exists!")
                                 End If
+                                rotate_map.Dispose()
+                                extra_map.Dispose()
+                                CAM1_img.Dispose()
                                 Exit Sub
                             Else
 
                                 Try
                                     rotate_map.Save(fpath, Imaging.ImageFormat.Png)
                                 Catch ex As Exception
+                                    MsgBox(ex.Message)
+                                    rotate_map.Dispose()
+                                    extra_map.Dispose()
+                                    Continue For
                                 End Try
                             End If
                             '''''''''''6'''''''''''''''''''''''''''
@@ -374,12 +396,19 @@ Partial Public Class RalretraScan
                                 ElseIf ComboBox语言.SelectedIndex = 2 Then
                                     MsgBox("Failed to take a picture, the picture already exists!")
                                 End If
+                                rotate_map.Dispose()
+                                extra_map.Dispose()
+                                CAM1_img.Dispose()
                                 Exit Sub
                             Else
 
                                 Try
                                     rotate_map.Save(fpath, Imaging.ImageFormat.Gif)
                                 Catch ex As Exception
+                                    MsgBox(ex.Message)
+                                    rotate_map.Dispose()
+                                    extra_map.Dispose()
+                                    Continue For
                                 End Try
                             End If
 
@@ -436,7 +465,6 @@ Partial Public Class RalretraScan
                         合并拍照(rotate_map)
                         ' Reached only for the first region in merge or ID-card mode. Later
                         ' regions in those modes are cropped and then dropped.
-                        CAM1_img.Dispose()
 
                         rotate_map.Dispose()
                     End If
@@ -446,6 +474,9 @@ Partial Public Class RalretraScan
                     ' path.
                     UpdateSuffix()
 
+                Else
+                    rotate_map.Dispose()
+                    extra_map.Dispose()
                 End If
 
             Else

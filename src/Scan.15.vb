@@ -204,13 +204,11 @@ Partial Public Class Scan
                             image.SetResolution(cam1resolutionX, cam1resolutionY)
                         End If
                         multiPDFpPro(文件夹, image)
-                        ' Exit Sub also skips the remaining regions, the pVal reset and
-                        ' UpdateSuffix.
+                        ' The remaining regions still go on; UpdateSuffix is skipped.
                         If (Not CheckBox保留素材.Checked And multiPDFCombine) Then
                             image.Dispose()
                             bmp_rotate.Dispose()
-                            CAM1_img.Dispose()
-                            Exit Sub
+                            Continue For
                         End If
 
                         ' Index to format: 0 bmp, 1 jpg, 2 tif, 3 pdf, 4 png, 5 gif. Other indexes
@@ -241,14 +239,17 @@ Partial Public Class Scan
                         ElseIf (ComboBox文件类型.SelectedIndex = 0) Then
                             文件夹 += ".bmp"
                             str = TextBox文件目录.Text & 纸张文件夹 & "\" & 文件夹
-                            ' A failed save is ignored, and the list entry still points to str.
+                            ' A failed save is shown, and nothing is listed for it.
                             Try
                                 If Config.isMirrorBitmap = 1 Then
                                     image = BitmapMirror(image)
                                 End If
                                 image.Save(str, ImageFormat.Bmp)
                             Catch ex As Exception
-
+                                MsgBox(ex.Message)
+                                image.Dispose()
+                                bmp_rotate.Dispose()
+                                Continue For
                             End Try
 
                         ElseIf ComboBox文件类型.SelectedIndex = 2 Then
@@ -260,6 +261,10 @@ Partial Public Class Scan
                                 End If
                                 image.Save(str, ImageFormat.Tiff)
                             Catch ex As Exception
+                                MsgBox(ex.Message)
+                                image.Dispose()
+                                bmp_rotate.Dispose()
+                                Continue For
                             End Try
                         ElseIf ComboBox文件类型.SelectedIndex = 3 Then
                             文件夹 += ".pdf"
@@ -275,7 +280,10 @@ Partial Public Class Scan
                                 End If
                                 image.Save(str, ImageFormat.Png)
                             Catch ex As Exception
-
+                                MsgBox(ex.Message)
+                                image.Dispose()
+                                bmp_rotate.Dispose()
+                                Continue For
                             End Try
                         ElseIf ComboBox文件类型.SelectedIndex = 5 Then
                             文件夹 += ".gif"
@@ -286,7 +294,10 @@ Partial Public Class Scan
                                 End If
                                 image.Save(str, ImageFormat.Gif)
                             Catch ex As Exception
-
+                                MsgBox(ex.Message)
+                                image.Dispose()
+                                bmp_rotate.Dispose()
+                                Continue For
                             End Try
                         End If
 
@@ -347,7 +358,6 @@ Partial Public Class Scan
                     ElseIf (j < 2) Then
                         '图像合并再处理
                         合并拍照(image)
-                        CAM1_img.Dispose()
                         image.Dispose() '2个图片都要释放掉
                     Else
                         '合并文件 啥也不干
@@ -355,6 +365,9 @@ Partial Public Class Scan
                     image.Dispose()
                     bmp_rotate.Dispose()
                     UpdateSuffix()
+                Else
+                    image.Dispose()
+                    bmp_rotate.Dispose()
                 End If
             End If
         Next
