@@ -231,6 +231,7 @@ Partial Public Class RalretraScan
             ' palette is set before cloning so the clone carries it.
             bmp.Palette = GetPalette()
             CAM1_img = CType(bmp.Clone, Bitmap)
+            bmp.Dispose()
             ' In the grey and black-and-white paths the result comes from the buffers, so GetBmp
             ' is disposed here. In the colour path without isDelBackCol, CAM1_img is GetBmp itself
             ' and is left alone.
@@ -485,6 +486,7 @@ Partial Public Class RalretraScan
             bmp.Palette = GetPalette()
             If Not bmp Is Nothing Then
                 CAM1_img = CType(bmp.Clone, Bitmap)
+                bmp.Dispose()
             End If
 
             If Not GetBmp Is Nothing Then
@@ -500,7 +502,7 @@ Partial Public Class RalretraScan
                 ' Every branch below runs DelBackColor2 on the buffer before wrapping it in a
                 ' 24bpp Bitmap.
                 If isCatchImg Then
-
+                    If Not Config.是否纠偏 Then
                     Dim starPos As Integer = ComboBox主头分辨率.Text.LastIndexOf("*")
                     Dim w As String = ComboBox主头分辨率.Text.Substring(0, starPos)
                     Dim g As String = ComboBox主头分辨率.Text.Substring(starPos + 1, ComboBox主头分辨率.Text.Length - starPos - 1)
@@ -515,6 +517,10 @@ Partial Public Class RalretraScan
                     If RoateCount = 1 Or RoateCount = 3 Then
                         DelBackColor2(insertBuf, g, w)
                         CAM1_img = New Bitmap(g, w, g * 3, PixelFormat.Format24bppRgb, getptr(insertBuf))
+                    End If
+                    Else
+                        DelBackColor2(mainBuf, 图片宽度, 图片高度)
+                        CAM1_img = New Bitmap(图片宽度, 图片高度, 图片宽度 * 3, PixelFormat.Format24bppRgb, getptr(mainBuf))
                     End If
 
 

@@ -253,6 +253,7 @@ Partial Public Class Scan
 
                 ' CAM1_img is the image handed on to followUpPro, 纠偏拍照 or the merge steps below.
                 CAM1_img = bitmap8.Clone
+                bitmap8.Dispose()
 
                 ' The grey path does not use GetBmp after this point, so it is released here.
                 If GetBmp IsNot Nothing Then
@@ -534,6 +535,7 @@ Partial Public Class Scan
                 bitmapb.Palette = GetPalette()
                 If bitmapb IsNot Nothing Then
                     CAM1_img = bitmapb.Clone
+                    bitmapb.Dispose()
                 End If
                 If GetBmp IsNot Nothing Then
                     GetBmp.Dispose()
@@ -544,11 +546,11 @@ Partial Public Class Scan
                 If Config.isDelBackCol = False Then
                     CAM1_img = GetBmp
                 Else
-                    ' Unlike the grey and black-and-white paths, this colour branch does not look
-                    ' at 是否纠偏. With isCatchImg set, it always reads insertBuf at the combo-box
-                    ' size. 帧位图 copies the whitened buffer into a bitmap of its own: libgdiplus
+                    ' As in the grey and black-and-white paths, deskewing reads mainBuf. With
+                    ' isCatchImg set and no deskewing, insertBuf is read at the combo-box size.
+                    ' 帧位图 copies the whitened buffer into a bitmap of its own: libgdiplus
                     ' draws and JPEG-encodes a 24bpp bitmap made over outside memory wrongly.
-                    If isCatchImg Then
+                    If isCatchImg And Config.是否纠偏 = False Then
                         Dim index As Integer = ComboBox主头分辨率.Text.LastIndexOf("*")
                         Dim st1 As String = ComboBox主头分辨率.Text.Substring(0, index)
                         Dim st2 As String = ComboBox主头分辨率.Text.Substring(index + 1, ComboBox主头分辨率.Text.Length - index - 1)
