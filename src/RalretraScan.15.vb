@@ -10,17 +10,20 @@ Partial Public Class RalretraScan
             Dim tString As String = lst.Name
             Dim tIndex As Integer = lst.Index
             fileArray.Add(tString)
+            Try
+                ' The item is removed from the list only once its file is deleted or gone.
+                System.IO.File.Delete(tString)
+            Catch ex As Exception
+                If System.IO.File.Exists(tString) Then MessageBox.Show(ex.Message) : Continue For
+            End Try
             ' The thumbnail is removed at the item's own index. Each item is added with image
             ' index Items.Count right after its thumbnail is appended, so the two lists stay in
             ' step only while removals are paired.
             ImageList1.Images.RemoveAt(tIndex)
             ListView1.Items.Remove(lst)
-            Try
-                ' The item is already gone from the list, and a failed file delete is ignored.
-                System.IO.File.Delete(tString)
-            Catch ex As Exception
-
-            End Try
+            For i As Integer = tIndex To ListView1.Items.Count - 1
+                ListView1.Items(i).ImageIndex = i
+            Next
         Next
     End Sub
 
@@ -96,9 +99,9 @@ Partial Public Class RalretraScan
                     height = height / 4
                     height = height * 4
                     ' The gap comes from the front capture's height, scaled by the box value in
-                    ' tenths. A height of 600 with "1" gives 60 px. CInt throws when the box is
-                    ' not numeric.
-                    Dim space As Integer = oneBmp.Height * CInt(TextBox身份证间距.Text) / 10
+                    ' tenths. A height of 600 with "1" gives 60 px. An empty or non-numeric box
+                    ' counts as 0.
+                    Dim space As Integer = oneBmp.Height * CInt(Val(TextBox身份证间距.Text)) / 10
                     bmp = New Bitmap(width, height)
                     Dim g As Graphics = Graphics.FromImage(bmp)
                     g.Clear(Color.White)
@@ -212,6 +215,7 @@ Partial Public Class RalretraScan
                 folder_path = "\" + dirName
                 Dim preDir As String = TextBox文件目录.Text + folder_path
                 If Dir(preDir, FileAttribute.Directory) = "" Then MkDir(preDir)
+                If Config.命名方式 = 5 AndAlso Dir(preDir + "\" + 当前日期, FileAttribute.Directory) = "" Then MkDir(preDir + "\" + 当前日期)
                 folder_path = folder_path
             End If
         End If
@@ -283,7 +287,7 @@ Partial Public Class RalretraScan
         Try
             Dim thumbnail As Bitmap
             thumbnail = GenThumbnail(bmp)
-            Me.ImageList1.Images.Add(thumbnail)
+            If Not isShotOcr Or Config.OCR是否保存图片 = 1 Then Me.ImageList1.Images.Add(thumbnail)
             If Config.命名方式 = 5 Then
                 ' The list shows the name without the date subfolder. Item Name keeps the full
                 ' path that delete, properties and rename read.
@@ -305,7 +309,7 @@ Partial Public Class RalretraScan
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
         ' All source captures are disposed after every save, so each merge needs fresh captures.

@@ -345,7 +345,7 @@ Partial Public Class Scan
                             End If
 
                         Catch ex As Exception
-
+                            MsgBox(ex.Message)
                         End Try
 
                         If isCopy Then

@@ -24,10 +24,13 @@ Partial Public Class Scan
                 Dim SLI As ListViewItem = SI.Current
                 selIndex.Add(SLI.Index)
                 Try
-                    ' A failed delete is ignored and the item is still dropped from the list.
+                    ' A file that cannot be deleted is reported and its item stays in the list.
                     System.IO.File.Delete(SLI.Name)
                 Catch ex As Exception
-
+                    If System.IO.File.Exists(SLI.Name) Then
+                        MsgBox(ex.Message)
+                        selIndex.Remove(SLI.Index)
+                    End If
                 End Try
             End While
         Finally
@@ -435,10 +438,10 @@ Partial Public Class Scan
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         ' The merged bitmap is disposed even if the thumbnail or OCR step threw, because those
-        ' errors are swallowed above; the shots stay for the window that shows them.
+        ' errors are caught above; the shots stay for the window that shows them.
         mergeBmp.Dispose()
         UpdateSuffix()
 

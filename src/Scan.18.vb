@@ -451,7 +451,7 @@ Partial Public Class Scan
                 qr.Show()
                 qr.Focus()
             End If
-            ' Any exception in the thumbnail or OCR step is swallowed, so the bitmaps below are
+            ' Any exception in the thumbnail or OCR step is shown and caught, so the bitmaps below are
             ' still disposed.
             Try
 
@@ -483,7 +483,7 @@ Partial Public Class Scan
                     ListView1.Items(ListView1.Items.Count - 1).EnsureVisible()
                 End If
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             End Try
 
             bm.Dispose()

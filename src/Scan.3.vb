@@ -410,6 +410,7 @@ Partial Public Class Scan
                     ListView1.Items(ListView1.Items.Count - 1).EnsureVisible()
                 End If
             Catch ex As Exception
+                MsgBox(ex.Message)
                 isOCRworking = False
             End Try
             bm_new.Dispose()

@@ -300,6 +300,7 @@ Partial Public Class Scan
                     End If
                 End If
             Catch ex As Exception
+                MsgBox(ex.Message)
             End Try
             CAM1_img.Dispose()
             UpdateSuffix()                              '更新条码文件计数
