@@ -335,6 +335,9 @@ Partial Public Class RalretraScan
                 If Dir(mmydir0, vbDirectory) = "" Then
                     MkDir(mmydir0)
                 End If
+                If Config.命名方式 = 5 AndAlso Dir(mmydir0 & "\" & 当前日期, vbDirectory) = "" Then
+                    MkDir(mmydir0 & "\" & 当前日期)
+                End If
                 mydir0 = mydir0
             End If
         End If
@@ -486,7 +489,7 @@ Partial Public Class RalretraScan
         Dim bm As Bitmap = mbmp
         Dim rect As New Rectangle(0, 0, mbmp.Width, mbmp.Height)
         Dim bmData As BitmapData
-        bmData = bm.LockBits(rect, ImageLockMode.[ReadOnly], PixelFormat.Format24bppRgb)
+        bmData = bm.LockBits(rect, ImageLockMode.ReadWrite, PixelFormat.Format24bppRgb)
 
         stride = bmData.Stride
         Scan0 = bmData.Scan0
