@@ -78,15 +78,16 @@ Partial Public Class RalretraScan
         strOutBuff = LSet(strOutBuff, 256)
         s = "ButtonLoad" : d = ""
         If GetPrivateProfileString(f, s, d, strOutBuff, strOutBuff.Length, strTmp) Then
-            ' Left up to the first space strips the padding from the buffer, but it also cuts the
-            ' value at its own first space. For example, a value of "Auto focus" yields "Auto".
+            ' In the blocks below, Left up to the first space strips the padding from the buffer,
+            ' but it also cuts the value at its own first space. For example, a value of
+            ' "Auto focus" yields "Auto".
             ' The value must also be shorter than the buffer so that at least one padding space
             ' remains. If the buffer is full, InStr returns 0, the length passed to Left becomes
-            ' -1, and Left throws an ArgumentException. Every block below extracts its text the
-            ' same way, so all of them share both rules.
-            Dim strTest As String = Strings.Left(strOutBuff, InStr(strOutBuff, " ") - 1)
-            ' ButtonLoad has no built-in text, so the parsed file value is used for every language
-            ' index, cut at its first space as described above.
+            ' -1, and Left throws an ArgumentException. Every block below extracts its text that
+            ' way, so all of them share both rules.
+            Dim strTest As String = strOutBuff.TrimEnd(" "c, Chr(0))
+            ' ButtonLoad has no built-in text, so the file value, with the trailing padding
+            ' removed, is used for every language index.
             ButtonLoad.Text = strTest
         End If
 

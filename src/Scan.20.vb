@@ -17,7 +17,7 @@ Partial Public Class Scan
     ''' <summary>
     ''' Reads each caption from the "Language" section of the INI file at strPath and applies it to
     ''' the form. Every key follows the same steps: reset a 256-space buffer, call
-    ''' GetPrivateProfileString with an empty default, then keep the text up to the first space. A
+    ''' GetPrivateProfileString with an empty default, then drop the trailing padding. A
     ''' file that lacks some keys updates only the controls it names; the rest keep whatever text
     ''' they already had.
     ''' </summary>
@@ -38,20 +38,17 @@ Partial Public Class Scan
         KeyString = ""
         ' ss is emptied and padded back to 256 spaces before every call because the API writes
         ' only over the front of the buffer. Without this, the tail of the previous, longer value
-        ' would sit before the first space and be cut into this caption. For example, reading
-        ' "Tab" after "Settings" would leave "ings" ahead of the padding.
+        ' would stay ahead of the padding and end up in this caption. For example, reading "Tab"
+        ' after "Settings" would leave "ings" ahead of the padding.
         ss = LSet(ss, 256)
         ' Len(ss) is 256, the buffer size handed to the API. The return value is the count of
         ' characters copied, so 0 means the key is missing, the value is empty or the file could
         ' not be read, because the default KeyString is "". In each of those cases the control
         ' keeps its current text.
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            ' Only the text before the first space in the buffer is kept, so a value such as "Save
-            ' settings" shows as "Save". This applies to every language file: a value must not
-            ' contain a space it needs to keep. If the buffer holds no space at all, InStr returns
-            ' 0 and Left is called with -1, which raises an ArgumentException. A value must
-            ' therefore leave some of the 256 padding spaces unused.
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            ' The trailing padding and the NUL that ends the value are dropped, so a value such as
+            ' "Save settings" shows whole.
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             ButtonPDF.Text = lpReturnedString
         End If
 
@@ -63,7 +60,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             ButtonTIF.Text = lpReturnedString
         End If
 
@@ -74,7 +71,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             ButtonLoad.Text = lpReturnedString
         End If
 
@@ -89,17 +86,15 @@ Partial Public Class Scan
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
 
 
-            ' Index 2 of ComboBox语言 is English. Since only the first word of an INI value survives
-            ' the cut, multi-word English tooltips are fixed in code here. The fixed text is still
-            ' applied only when the key exists in the file; without the key, the tooltip is not
-            ' changed in any language. The buffer is not cut in this branch, so the no-space case
-            ' cannot throw here.
+            ' Index 2 of ComboBox语言 is English, whose tooltip is fixed in code here. The fixed
+            ' text is still applied only when the key exists in the file; without the key, the
+            ' tooltip is not changed in any language.
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 ToolStripButtonFocus.ToolTipText = "Auto focus"
             Else
 
 
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 ToolStripButtonFocus.ToolTipText = lpReturnedString
             End If
         End If
@@ -116,7 +111,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 ToolStripButton裁剪.ToolTipText = "Manual cutting"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 ToolStripButton裁剪.ToolTipText = lpReturnedString
             End If
         End If
@@ -131,7 +126,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 ToolStripButton左旋.ToolTipText = "Left rotate"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 ToolStripButton左旋.ToolTipText = lpReturnedString
             End If
         End If
@@ -147,7 +142,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 ToolStripButton右旋.ToolTipText = "Right rotate"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 ToolStripButton右旋.ToolTipText = lpReturnedString
             End If
         End If
@@ -159,9 +154,8 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
-            ' There is no English override for this key. An English value must be a single word,
-            ' or only its first word will show.
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
+            ' There is no English override for this key.
             ToolStripButton适合大小.ToolTipText = lpReturnedString
         End If
 
@@ -172,7 +166,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             ToolStripButton缩小.ToolTipText = lpReturnedString
         End If
 
@@ -183,7 +177,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             ToolStripButton放大.ToolTipText = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -193,7 +187,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             ToolStripButton实际像素.ToolTipText = lpReturnedString
         End If
 
@@ -208,7 +202,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 ToolStripButton全屏.ToolTipText = "Full screen"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 ToolStripButton全屏.ToolTipText = lpReturnedString
             End If
         End If
@@ -219,7 +213,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             ' The keys TabControl11, TabControl12 and TabControl13 map to pages 0, 1 and 2 by
             ' position. Reordering the pages changes which tab gets which caption. Item(n) throws
             ' if the control has fewer pages than that.
@@ -232,7 +226,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             TabControl1.TabPages.Item(1).Text = lpReturnedString
         End If
 
@@ -242,7 +236,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             TabControl1.TabPages.Item(2).Text = lpReturnedString
         End If
 
@@ -259,7 +253,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.GroupBox1.Text = "Main camera"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.GroupBox1.Text = lpReturnedString
             End If
         End If
@@ -270,7 +264,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label2.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -280,7 +274,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label3.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -290,7 +284,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox自动纠偏.Text = lpReturnedString
         End If
 
@@ -301,7 +295,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             RadioButton单图.Text = lpReturnedString
         End If
 
@@ -312,7 +306,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             RadioButton多图.Text = lpReturnedString
         End If
         ''''''''''''''''''''''''''''''''''''''''''''''
@@ -322,7 +316,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox黑边补白.Text = lpReturnedString
         End If
 
@@ -337,7 +331,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.GroupBox2.Text = "Save settings"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.GroupBox2.Text = lpReturnedString
             End If
         End If
@@ -349,8 +343,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            ' With English selected, both labels get the fixed "File type", since the INI value
-            ' would be cut to "File".
+            ' With English selected, both labels get the fixed "File type".
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Label4.Text = "File type"
                 ' Label23 shows the same caption as Label4 in both branches. There is no separate
@@ -358,7 +351,7 @@ Partial Public Class Scan
                 Label23.Text = "File type"
 
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Label4.Text = lpReturnedString
                 Label23.Text = lpReturnedString
             End If
@@ -378,7 +371,7 @@ Partial Public Class Scan
                 Label5.Text = "Color type"
 
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Label5.Text = lpReturnedString
             End If
         End If
@@ -392,7 +385,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label1.Text = lpReturnedString
         End If
         ''''''''''''''''''''''''''''''''''
@@ -402,7 +395,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Button浏览.Text = lpReturnedString
         End If
         ''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -416,7 +409,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.GroupBox11.Text = "Naming rules"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.GroupBox11.Text = lpReturnedString
             End If
         End If
@@ -427,7 +420,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             RadioButton1.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -437,7 +430,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label8.Text = lpReturnedString
         End If
 
@@ -448,7 +441,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             RadioButton2.Text = lpReturnedString
         End If
 
@@ -459,7 +452,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             RadioButton4.Text = lpReturnedString
         End If
         ''''''''''''''''''''''''''''''''''
@@ -469,7 +462,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             RadioButton3.Text = lpReturnedString
         End If
 
@@ -480,7 +473,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             RadioButton8.Text = lpReturnedString
         End If
 
@@ -494,13 +487,12 @@ Partial Public Class Scan
 
 
             If Me.ComboBox语言.SelectedIndex = 2 Then
-                ' The English caption is fixed because the INI value would be cut to its first
-                ' word.
+                ' The English caption is fixed in code.
                 Me.RadioButton5.Text = "Time by folder"
             Else
 
 
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.RadioButton5.Text = lpReturnedString
             End If
         End If
@@ -517,7 +509,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.GroupBox7.Text = "Image merging"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.GroupBox7.Text = lpReturnedString
             End If
         End If
@@ -532,7 +524,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox图像合并.Text = lpReturnedString
         End If
 
@@ -544,7 +536,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label10.Text = lpReturnedString
             ' Label20 shares Label10's caption and has no key of its own.
             Label20.Text = lpReturnedString
@@ -560,7 +552,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
 
             CheckBox垂直.Text = lpReturnedString
             ' RadioButton6 reuses the CheckBox垂直 caption; there is no separate key for it.
@@ -575,7 +567,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
 
             CheckBox水平.Text = lpReturnedString
             ' RadioButton7 reuses the CheckBox水平 caption; there is no separate key for it.
@@ -589,7 +581,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label11.Text = lpReturnedString
             ' Label18 shares Label11's caption and has no key of its own.
             Label18.Text = lpReturnedString
@@ -603,7 +595,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBoxTwo.Text = lpReturnedString
         End If
 
@@ -614,7 +606,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBoxFour.Text = lpReturnedString
         End If
 
@@ -625,7 +617,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBoxFour.Text = lpReturnedString
         End If
 
@@ -639,7 +631,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.GroupBox6.Text = "Multi page PDF"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.GroupBox6.Text = lpReturnedString
             End If
         End If
@@ -650,7 +642,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox多页PDF.Text = lpReturnedString
         End If
 
@@ -666,7 +658,7 @@ Partial Public Class Scan
                 Me.CheckBox保留素材.Text = "Save material"
             Else
 
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.CheckBox保留素材.Text = lpReturnedString
 
             End If
@@ -684,7 +676,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.GroupBox4.Text = "Image quality"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.GroupBox4.Text = lpReturnedString
             End If
         End If
@@ -695,7 +687,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label16.Text = lpReturnedString
         End If
         ''''''''''''''''''''''''''''''''''''''
@@ -705,7 +697,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label17.Text = lpReturnedString
         End If
 
@@ -715,7 +707,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label24.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''
@@ -729,7 +721,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.GroupBox3.Text = "Image setting"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.GroupBox3.Text = lpReturnedString
             End If
         End If
@@ -740,7 +732,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label6.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''
@@ -750,7 +742,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label7.Text = lpReturnedString
         End If
 
@@ -765,7 +757,7 @@ Partial Public Class Scan
                 Me.CheckBox自动曝光.Text = "Auto exposure"
             Else
 
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.CheckBox自动曝光.Text = lpReturnedString
             End If
         End If
@@ -776,7 +768,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Button默认.Text = lpReturnedString
         End If
         '''''''''''''''''''''''
@@ -786,7 +778,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Button主图像设置.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''
@@ -801,7 +793,7 @@ Partial Public Class Scan
                 Me.GroupBox8.Text = "Watermark configuration"
             Else
 
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.GroupBox8.Text = lpReturnedString
             End If
         End If
@@ -812,7 +804,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox打水印.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''
@@ -822,7 +814,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Button配水印.Text = lpReturnedString
         End If
 
@@ -833,7 +825,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             GroupBox12.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''
@@ -848,7 +840,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.RadioButton缩放.Text = "Zoom print"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.RadioButton缩放.Text = lpReturnedString
             End If
         End If
@@ -859,7 +851,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Button打印.Text = lpReturnedString
         End If
 
@@ -870,7 +862,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             GroupBox5.Text = lpReturnedString
         End If
 
@@ -891,7 +883,7 @@ Partial Public Class Scan
             Else
 
 
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.CheckBoxPDF加密.Text = lpReturnedString
             End If
         End If
@@ -902,7 +894,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Me.CheckBoxSound.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''
@@ -918,7 +910,7 @@ Partial Public Class Scan
 
             Else
 
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.CheckBoxQR.Text = lpReturnedString
             End If
         End If
@@ -938,7 +930,7 @@ Partial Public Class Scan
 
             Else
 
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.CheckBox去灰.Text = lpReturnedString
             End If
         End If
@@ -955,7 +947,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.GroupBox身份证.Text = "ID Model"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.GroupBox身份证.Text = lpReturnedString
             End If
         End If
@@ -968,7 +960,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox身份证.Text = lpReturnedString
         End If
 
@@ -980,7 +972,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label身份证间隔.Text = lpReturnedString
             ' Label21 first receives the Label身份证间隔 caption. The separate "Label21" key read
             ' further down overwrites it when present, so the order of these two blocks decides
@@ -1000,7 +992,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.GroupBox10.Text = "Sub camera"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.GroupBox10.Text = lpReturnedString
             End If
         End If
@@ -1013,7 +1005,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox打开副摄像头.Text = lpReturnedString
         End If
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -1023,7 +1015,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label13.Text = lpReturnedString
         End If
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -1033,7 +1025,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label14.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -1043,7 +1035,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label19.Text = lpReturnedString
         End If
 
@@ -1059,7 +1051,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.CheckBox与主画合并.Text = "Merge with main"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.CheckBox与主画合并.Text = lpReturnedString
             End If
         End If
@@ -1072,11 +1064,10 @@ Partial Public Class Scan
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 ' The fixed English captions for the two merge directions differ only in the "(V)"
-                ' and "(H)" suffix. The INI values cannot carry that suffix because of the
-                ' first-space cut.
+                ' and "(H)" suffix.
                 Me.CheckBox上下合并.Text = "Merge with main(V)"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.CheckBox上下合并.Text = lpReturnedString
             End If
         End If
@@ -1094,7 +1085,7 @@ Partial Public Class Scan
                 Me.CheckBox左右合并.Text = "Merge with main(H)"
 
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.CheckBox左右合并.Text = lpReturnedString
             End If
         End If
@@ -1105,7 +1096,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Button副头拍照.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''''''
@@ -1119,7 +1110,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.GroupBox17.Text = "Sub Image setting"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.GroupBox17.Text = lpReturnedString
             End If
         End If
@@ -1131,7 +1122,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Button副头设置.Text = lpReturnedString
             ' isUseOcrFun controls only whether tab page 3 is renamed; Button副头设置 gets the caption
             ' either way.
@@ -1149,7 +1140,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label15.Text = lpReturnedString
         End If
 
@@ -1163,7 +1154,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
 
             Me.ColorCheckBox.Text = lpReturnedString
 
@@ -1177,7 +1168,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
 
             Me.GrayCheckBox.Text = lpReturnedString
         End If
@@ -1189,7 +1180,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
 
             Me.BlackCheckBox.Text = lpReturnedString
         End If
@@ -1201,7 +1192,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Button主头拍照.Text = lpReturnedString
             ' Button12 carries the same caption as Button主头拍照 and has no key of its own.
             Button12.Text = lpReturnedString
@@ -1212,7 +1203,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Button连拍.Text = lpReturnedString
         End If
 
@@ -1223,7 +1214,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Button定时连拍.Text = lpReturnedString
         End If
 
@@ -1234,7 +1225,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             ' Unlike the other tool strip buttons in this method, 录像 and 录像1 get Text rather than
             ' ToolTipText. Both share the one key.
             ToolStripButton录像.Text = lpReturnedString
@@ -1248,7 +1239,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             ' For this tool strip button the caption goes into ToolTipText, as for the zoom and
             ' rotate buttons above.
             ToolStripButton身份证.ToolTipText = lpReturnedString
@@ -1261,7 +1252,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Me.GroupBox13.Text = lpReturnedString
         End If
         ''''''''''''''''''''''''''''''''''''''
@@ -1271,7 +1262,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
 
             Me.Checkbox镜像拍摄.Text = lpReturnedString
 
@@ -1284,7 +1275,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Button手动合并.Text = lpReturnedString
 
         End If
@@ -1296,7 +1287,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label22.Text = lpReturnedString
         End If
 
@@ -1306,7 +1297,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             ' This block runs after the Label身份证间隔 block. A "Label21" key in the file therefore
             ' wins over the caption shared from Label身份证间隔.
             Label21.Text = lpReturnedString
@@ -1314,8 +1305,8 @@ Partial Public Class Scan
         ''''''''''''''''''''''''''''''''''''''''''''
         path = strPath
         ss = ""
-        ' The key "ToolStripSelectAll" drives ToolStripMenuItem全选; the English text is fixed for
-        ' the same first-word reason as above.
+        ' The key "ToolStripSelectAll" drives ToolStripMenuItem全选; the English text is fixed in
+        ' code.
         KeyName = "ToolStripSelectAll"
         KeyString = ""
         ss = LSet(ss, 256)
@@ -1325,7 +1316,7 @@ Partial Public Class Scan
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.ToolStripMenuItem全选.Text = "Select All"
             Else
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.ToolStripMenuItem全选.Text = lpReturnedString
             End If
         End If
@@ -1341,7 +1332,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             删除ToolStripMenuItem.Text = lpReturnedString
         End If
 
@@ -1352,7 +1343,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             打开ToolStripMenuItem.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''
@@ -1362,7 +1353,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             复制ToolStripMenuItem.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -1375,12 +1366,12 @@ Partial Public Class Scan
 
 
             ' With English selected, the menu item gets "Print preview"; any other language takes
-            ' the first word of the INI value.
+            ' the INI value.
             If Me.ComboBox语言.SelectedIndex = 2 Then
                 Me.ToolStripMenuItem2.Text = "Print preview"
             Else
 
-                lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+                lpReturnedString = ss.TrimEnd(" "c, Chr(0))
                 Me.ToolStripMenuItem2.Text = lpReturnedString
             End If
         End If
@@ -1392,7 +1383,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             ToolStripMenuItem1.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''
@@ -1402,7 +1393,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             重命名ToolStripMenuItem.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''
@@ -1412,7 +1403,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             属性ToolStripMenuItem.Text = lpReturnedString
         End If
 
@@ -1425,7 +1416,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Me.CheckBoxPDFName.Text = lpReturnedString
         End If
 
@@ -1438,7 +1429,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Me.CheckBoxOCR保存图片.Text = lpReturnedString
         End If
 
@@ -1450,7 +1441,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Me.ButtonOCR.Text = lpReturnedString
         End If
         '''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -1460,7 +1451,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Me.GroupBox19.Text = lpReturnedString
         End If
 
@@ -1472,7 +1463,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox_ZhanpingStart.Text = lpReturnedString
         End If
 
@@ -1484,7 +1475,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox_ZhanpingFinger.Text = lpReturnedString
         End If
 
@@ -1497,7 +1488,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox_ZhanpingQubian.Text = lpReturnedString
         End If
 
@@ -1509,7 +1500,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox_FingerDouble.Text = lpReturnedString
         End If
 
@@ -1521,7 +1512,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             Label25.Text = lpReturnedString
         End If
 
@@ -1532,7 +1523,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox_zhanpingQuD.Text = lpReturnedString
         End If
 
@@ -1544,7 +1535,7 @@ Partial Public Class Scan
         KeyString = ""
         ss = LSet(ss, 256)
         If GetPrivateProfileString(sectionName, KeyName, KeyString, ss, Len(ss), path) <> 0 Then
-            lpReturnedString = Strings.Left(ss, InStr(ss, " ") - 1)
+            lpReturnedString = ss.TrimEnd(" "c, Chr(0))
             CheckBox_zhanpingBW.Text = lpReturnedString
         End If
 

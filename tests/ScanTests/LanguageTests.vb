@@ -10,9 +10,8 @@ Public Class LanguageTests
         Dim english = captions()
         OnUi(Sub() Main.ComboBox语言.SelectedIndex = 0)
         Dim chinese = captions()
-        ' The captions keep the NUL the INI call ends the value with.
-        Assert.Equal(File("English.ini", keys), english.Select(Function(c) c.TrimEnd(ChrW(0))))
-        Assert.Equal(File("Chinese.ini", keys), chinese.Select(Function(c) c.TrimEnd(ChrW(0))))
+        Assert.Equal(File("English.ini", keys), english)
+        Assert.Equal(File("Chinese.ini", keys), chinese)
     End Sub
 
     Private Shared ReadOnly Shipped As String = Path.Combine(Path.GetDirectoryName(GetType(Scan.Scan).Assembly.Location), "Language")
