@@ -29,7 +29,7 @@ Partial Public Class Scan
         Else
 
             FaceCheck.Top = Me.Top + 50
-            FaceCheck.Left = Me.Width - ShenFenZheng.Width - 25
+            FaceCheck.Left = Me.Left + Me.Width - ShenFenZheng.Width - 25
             FaceCheck.TopMost = True
         End If
 
