@@ -163,7 +163,7 @@ Partial Public Class RalretraScan
             End If
             Dim tmpInterval As Integer = 0
             ' An empty box means no gap between the pictures.
-            If TextBox手动合并间隔.Text.Length > 0 Then tmpInterval = TextBox手动合并间隔.Text
+            If TextBox手动合并间隔.Text.Length > 0 Then Integer.TryParse(TextBox手动合并间隔.Text, tmpInterval)
             手动合并图片垂直(pdfPathList.Count, pdfPathList, tmpInterval, tmpisJoinColor)
 
 
