@@ -106,6 +106,7 @@ Partial Public Class RalretraScan
             bmp_grayScale.Palette = GetPalette()
             P_img = bmp_grayScale
             CAM1_img = P_img.Clone()
+            bmp_grayScale.Dispose()
         ElseIf Config.颜色格式Index = 2 Then
             toGray8Bit(mainBuf, 图片宽度, 图片高度)
             ' The threshold is computed over the whole frame, not just the selection, so the areas
@@ -116,6 +117,7 @@ Partial Public Class RalretraScan
             bmp_grayScale.Palette = GetPalette()
             P_img = bmp_grayScale
             CAM1_img = P_img.Clone()
+            bmp_grayScale.Dispose()
         Else
             If Config.isDelBackCol Then
                 DelBackColor2(mainBuf, 图片宽度, 图片高度)
@@ -201,11 +203,15 @@ Partial Public Class RalretraScan
                 End If
             ElseIf Config.命名方式 = 5 Then
                 Dim bases As String
-                ' The date folder is created under the main directory. The name carries the folder
-                ' prefix, which is removed again before the name is listed.
+                ' The date folder is created under the main directory, or under the custom
+                ' subfolder when one is used. The name carries the folder prefix, which is
+                ' removed again before the name is listed.
                 bases = TextBox文件目录.Text & "\" & 当前日期
+                If CheckBox定义文件夹.Checked And TextBox定义文件夹.Text.Length > 0 Then
+                    bases = TextBox文件目录.Text & "\" & TextBox定义文件夹.Text & "\" & 当前日期
+                End If
                 If Dir(bases, vbDirectory) = "" Then
-                    MkDir(bases)
+                    Directory.CreateDirectory(bases)
                 End If
                 filename = 当前日期 & "\" & Format(Now, "yyyyMMddHHmmssff")
             ElseIf Config.命名方式 = 6 Then
@@ -294,6 +300,8 @@ Partial Public Class RalretraScan
                         ElseIf ComboBox语言.SelectedIndex = 2 Then
                             MsgBox("Failed to take a picture, the picture already exists!")
                         End If
+                        A_img.Dispose()
+                        CAM1_img.Dispose()
                         Exit Sub
                     End If
 
@@ -313,6 +321,8 @@ Partial Public Class RalretraScan
                     ElseIf ComboBox语言.SelectedIndex = 2 Then
                         MsgBox("Failed to take a picture, the picture already exists!")
                     End If
+                    A_img.Dispose()
+                    CAM1_img.Dispose()
                     Exit Sub
                 End If
                 A_img.SetResolution(X_dpi, Y_dpi)
@@ -330,6 +340,8 @@ Partial Public Class RalretraScan
                     ElseIf ComboBox语言.SelectedIndex = 2 Then
                         MsgBox("Failed to take a picture, the picture already exists!")
                     End If
+                    A_img.Dispose()
+                    CAM1_img.Dispose()
                     Exit Sub
                 End If
                 A_img.SetResolution(X_dpi, Y_dpi)
@@ -352,6 +364,8 @@ Partial Public Class RalretraScan
                     ElseIf ComboBox语言.SelectedIndex = 2 Then
                         MsgBox("Failed to take a picture, the picture already exists!")
                     End If
+                    A_img.Dispose()
+                    CAM1_img.Dispose()
                     Exit Sub
                 End If
                 A_img.SetResolution(X_dpi, Y_dpi)
@@ -369,6 +383,8 @@ Partial Public Class RalretraScan
                     ElseIf ComboBox语言.SelectedIndex = 2 Then
                         MsgBox("Failed to take a picture, the picture already exists!")
                     End If
+                    A_img.Dispose()
+                    CAM1_img.Dispose()
                     Exit Sub
                 End If
                 A_img.SetResolution(X_dpi, Y_dpi)
@@ -477,13 +493,16 @@ Partial Public Class RalretraScan
                     suffix = Strings.Right(pathlist(i), 3)
                     suffix = suffix.ToLower
                     If suffix = "jpg" Or suffix = "bmp" Or suffix = "png" Or suffix = "tif" Or LCase(Strings.Right(pathlist(i), 4)) = "tiff" Or suffix = "gif" Then
-                        Dim fs As New FileStream(pathlist(i), FileMode.Open, FileAccess.Read)
                         Dim shotimg As Bitmap
-                        ' The image from the stream is used only to build the thumbnail before the
-                        ' stream is closed.
-                        shotimg = GenThumbnail(Image.FromStream(fs, False))
-                        fs.Flush()
-                        fs.Close()
+                        Using fs As New FileStream(pathlist(i), FileMode.Open, FileAccess.Read)
+                            ' The image from the stream is used only to build the thumbnail before the
+                            ' stream is closed.
+                            Using srcImg As Image = Image.FromStream(fs, False)
+                                shotimg = GenThumbnail(srcImg)
+                            End Using
+                            fs.Flush()
+                            fs.Close()
+                        End Using
                         ImageList1.Images.Add(shotimg)
                         ListView1.Items.Add(filenamelist(i), ListView1.Items.Count)
                         ListView1.Items(ListView1.Items.Count - 1).Name = pathlist(i) '记录文件名路径
@@ -555,7 +574,7 @@ Partial Public Class RalretraScan
 
             suffix = Strings.Right(c.Text, 3)
             suffix = suffix.ToLower
-            If suffix = "bmp" Or suffix = "jpg" Or suffix = "png" Or LCase(Strings.Right(c.Text, 4)) = "tiff" Or suffix = "gif" Then
+            If suffix = "bmp" Or suffix = "jpg" Or suffix = "png" Or suffix = "tif" Or LCase(Strings.Right(c.Text, 4)) = "tiff" Or suffix = "gif" Then
 
                 tifPathList.Add(c.Name) '把每一页的文件路径加入
             End If

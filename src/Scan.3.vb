@@ -96,6 +96,7 @@ Partial Public Class Scan
             ' image is cloned and drawn.
             bmpObj.Palette = GetPalette()
             CAM1_img = bmpObj.Clone
+            bmpObj.Dispose()
         ElseIf Config.颜色格式Index = 2 Then
             toGray8Bit(mainBuf, 图片宽度, 图片高度)
             Dim blackTh As Integer
@@ -105,6 +106,7 @@ Partial Public Class Scan
             Dim bmpObj As New Bitmap(图片宽度, 图片高度, 图片宽度, Imaging.PixelFormat.Format8bppIndexed, getptr(mainBuf))
             bmpObj.Palette = GetPalette()
             CAM1_img = bmpObj.Clone
+            bmpObj.Dispose()
         Else
             If Config.isDelBackCol Then
                 DelBackColor2(mainBuf, 图片宽度, 图片高度)
@@ -498,10 +500,10 @@ Partial Public Class Scan
 
                         ' The stream is closed right after GenThumbnail, so the thumbnail must not
                         ' depend on the stream.
-                        Dim fs As New FileStream(strPath(i), FileMode.Open, FileAccess.Read)
-                        Dim b As Bitmap = GenThumbnail(Image.FromStream(fs, False))
-                        fs.Flush()
-                        fs.Close()
+                        Dim b As Bitmap
+                        Using fs As New FileStream(strPath(i), FileMode.Open, FileAccess.Read), img As Image = Image.FromStream(fs, False)
+                            b = GenThumbnail(img)
+                        End Using
 
                         ImageList1.Images.Add(b)
                         ListView1.Items.Add(strName(i), ListView1.Items.Count)
