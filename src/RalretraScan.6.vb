@@ -37,11 +37,12 @@ Partial Public Class RalretraScan
             Dim s As String
 
             For i = 0 To camCount - 1
+                Array.Clear(camName, 0, camName.Length)
                 CAMAPI_CameraName(i, camName, 2048)
                 s = ""
 
                 ' Camera names come back as GB2312 bytes.
-                s = System.Text.Encoding.GetEncoding("gb2312").GetString(camName)
+                s = System.Text.Encoding.GetEncoding("gb2312").GetString(camName).TrimEnd(Chr(0))
 
                 Me.ComboBox主摄像头.Items.Add(s)
 
@@ -261,9 +262,9 @@ Partial Public Class RalretraScan
                 strw1 = Me.Config.ResolutionStr.Substring(xr + 1, Me.Config.ResolutionStr.Length - xr - 1)
 
                 xr2 = str1.LastIndexOf("*")
-                strl = str1.Substring(0, xr)
+                strl = str1.Substring(0, xr2)
 
-                strw = str1.Substring(xr + 1, str1.Length - xr - 1)
+                strw = str1.Substring(xr2 + 1, str1.Length - xr2 - 1)
                 If Val(strl1) = Val(strl) And Val(strw1) = Val(strw) Then
 
                     ' Setting SelectedIndex runs ComboBox主头分辨率_SelectedIndexChanged, which
@@ -535,6 +536,9 @@ Partial Public Class RalretraScan
             End If
         End If
         g.Dispose()
+        solidbrush1.Dispose()
+        myFont.Dispose()
+        fengerFont.Dispose()
 
 
         ' The input bitmap is disposed here. Callers must not use mbmp after this call and own the
@@ -683,13 +687,13 @@ Partial Public Class RalretraScan
             End If
 
         ElseIf myMainCam.maxWidth = 4208 Then
-            If Me.ComboBox主头分辨率.SelectedIndex = 0 Then
+            If Me.ComboBox主头分辨率.SelectedIndex <= 1 Then
                 myMainCam.width = 4208
                 myMainCam.height = 3120
             Else
 
-                myMainCam.width = mImgWidth(Me.ComboBox主头分辨率.SelectedIndex - 1)
-                myMainCam.height = mImgHeight(Me.ComboBox主头分辨率.SelectedIndex - 1)
+                myMainCam.width = mImgWidth(Me.ComboBox主头分辨率.SelectedIndex - 2)
+                myMainCam.height = mImgHeight(Me.ComboBox主头分辨率.SelectedIndex - 2)
             End If
 
         ElseIf myMainCam.maxWidth = 4608 Then
@@ -836,7 +840,9 @@ Partial Public Class RalretraScan
             DelBackColor(pathInt)
             Dim afterDeleteImages As FileStream = New FileStream(path, FileMode.Open, FileAccess.Read)
 
-            tbmp = Bitmap.FromStream(afterDeleteImages, False)
+            Using loadedImage As Image = Bitmap.FromStream(afterDeleteImages, False)
+                tbmp = New Bitmap(loadedImage)
+            End Using
             afterDeleteImages.Flush()
             afterDeleteImages.Close()
         End If

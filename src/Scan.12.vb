@@ -404,11 +404,12 @@ Partial Public Class Scan
                     Dim zarray() As Byte = New Byte(7) {}
                     Dim znamearray() As Byte = New Byte(2048) {}
                     ' Both combo boxes get the same names in device order, so a combo index equals
-                    ' the camera index. Each name is decoded from the whole buffer as GB2312.
+                    ' the camera index. Each name is decoded as GB2312 without its trailing zero bytes.
                     For i As Integer = 0 To camCount - 1 Step 1
+                        System.Array.Clear(znamearray, 0, znamearray.Length)
                         CAMAPI_CameraName(i, znamearray, 2048)
                         Dim StrName As String = ""
-                        StrName = System.Text.Encoding.GetEncoding("gb2312").GetString(znamearray)
+                        StrName = System.Text.Encoding.GetEncoding("gb2312").GetString(znamearray).TrimEnd(ChrW(0))
                         Me.ComboBox主摄像头.Items.Add(StrName)
                         Me.ComboBox副摄像头.Items.Add(StrName)
                     Next

@@ -770,9 +770,10 @@ Partial Public Class Scan
 
 
         For i = 0 To secCamCount - 1
+            Array.Clear(brg2, 0, brg2.Length)
             CAMAPI_CameraName(i, brg2, 2048)
             Nam = ""
-            Nam = System.Text.Encoding.GetEncoding("gb2312").GetString(brg2)
+            Nam = System.Text.Encoding.GetEncoding("gb2312").GetString(brg2).TrimEnd(ChrW(0))
             Me.ComboBox副摄像头.Items.Add(Nam)
         Next
 

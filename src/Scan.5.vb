@@ -39,10 +39,11 @@ Partial Public Class Scan
             Dim StdName(7) As Byte
             Dim Qneme(2048) As Byte
             For i = 0 To nCount - 1  '检测PIX 摄像头。
+                Array.Clear(Qneme, 0, Qneme.Length)
                 CAMAPI_CameraName(i, Qneme, 2048)
                 camname = ""
                 ' The name bytes are decoded as GB2312.
-                camname = System.Text.Encoding.GetEncoding("gb2312").GetString(Qneme)
+                camname = System.Text.Encoding.GetEncoding("gb2312").GetString(Qneme).TrimEnd(ChrW(0))
                 ComboBox主摄像头.Items.Add(camname)
             Next
             ' This flag stays False until the open attempt below, so the SelectedIndexChanged
