@@ -119,6 +119,7 @@ Partial Public Class RalretraScan
                     sdir1 = "\" + sdir
                     Dim dirname As String = TextBox文件目录.Text & sdir1
                     If Dir(dirname, vbDirectory) = vbNullString Then MkDir(dirname)
+                    If Config.命名方式 = 5 AndAlso Dir(dirname & "\" & 当前日期, vbDirectory) = vbNullString Then MkDir(dirname & "\" & 当前日期)
                     sdir1 = sdir1
                 End If
             End If
@@ -192,6 +193,7 @@ Partial Public Class RalretraScan
                     ' thumbnail, the list entry, UpdateSuffix and printing, so the next capture
                     ' gets the same suffix.
                     If FileExists = True Then
+                        CAM1_img.Dispose()
                         If ComboBox语言.SelectedIndex = 0 Then
                             MsgBox("拍照失败,图片已存在!")
                             Return
@@ -214,6 +216,7 @@ Partial Public Class RalretraScan
                 s_path = TextBox文件目录.Text & sdir1 & "\" & s_title
                 Dim FileExists As Boolean = CheckFileExists(s_path)
                 If FileExists = True Then
+                    CAM1_img.Dispose()
                     If ComboBox语言.SelectedIndex = 0 Then
                         MsgBox("拍照失败,图片已存在!")
                         Return
@@ -227,12 +230,14 @@ Partial Public Class RalretraScan
                     Return
                 Else
 
-                    ' A failed save is ignored. The capture is still thumbnailed and listed under
-                    ' s_path.
+                    ' A failed save is reported, and the capture is not thumbnailed or listed.
                     Try
                         CAM1_img.Save(s_path, System.Drawing.Imaging.ImageFormat.Bmp)
 
                     Catch ex As Exception
+                        MsgBox(ex.Message)
+                        CAM1_img.Dispose()
+                        Return
                     End Try
                 End If
             ElseIf ComboBox文件类型.SelectedIndex = 2 Then
@@ -240,6 +245,7 @@ Partial Public Class RalretraScan
                 s_path = TextBox文件目录.Text & sdir1 & "\" & s_title
                 Dim FileExists As Boolean = CheckFileExists(s_path)
                 If FileExists = True Then
+                    CAM1_img.Dispose()
                     If ComboBox语言.SelectedIndex = 0 Then
                         MsgBox("拍照失败,图片已存在!")
                         Return
@@ -257,6 +263,9 @@ Partial Public Class RalretraScan
                         CAM1_img.Save(s_path, System.Drawing.Imaging.ImageFormat.Tiff)
 
                     Catch ex As Exception
+                        MsgBox(ex.Message)
+                        CAM1_img.Dispose()
+                        Return
                     End Try
                 End If
             ElseIf ComboBox文件类型.SelectedIndex = 3 Then
@@ -271,6 +280,7 @@ Partial Public Class RalretraScan
                 s_path = TextBox文件目录.Text & sdir1 & "\" & s_title
                 Dim FileExists As Boolean = CheckFileExists(s_path)
                 If FileExists = True Then
+                    CAM1_img.Dispose()
                     If ComboBox语言.SelectedIndex = 0 Then
                         MsgBox("拍照失败,图片已存在!")
                         Return
@@ -288,6 +298,9 @@ Partial Public Class RalretraScan
                         CAM1_img.Save(s_path, System.Drawing.Imaging.ImageFormat.Png)
 
                     Catch ex As Exception
+                        MsgBox(ex.Message)
+                        CAM1_img.Dispose()
+                        Return
                     End Try
                 End If
             ElseIf ComboBox文件类型.SelectedIndex = 5 Then
@@ -295,6 +308,7 @@ Partial Public Class RalretraScan
                 s_path = TextBox文件目录.Text & sdir1 & "\" & s_title
                 Dim FileExists As Boolean = CheckFileExists(s_path)
                 If FileExists = True Then
+                    CAM1_img.Dispose()
                     If ComboBox语言.SelectedIndex = 0 Then
                         MsgBox("拍照失败,图片已存在!")
                         Return
@@ -311,6 +325,9 @@ Partial Public Class RalretraScan
                     Try
                         CAM1_img.Save(s_path, ImageFormat.Gif)
                     Catch ex As Exception
+                        MsgBox(ex.Message)
+                        CAM1_img.Dispose()
+                        Return
                     End Try
                 End If
             End If

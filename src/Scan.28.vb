@@ -153,6 +153,7 @@ Partial Public Class Scan
                         dirName = dirName
                     End If
                 End If
+                If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & dirName & "\" & 当前日期, vbDirectory) = "" Then MkDir(TextBox文件目录.Text & dirName & "\" & 当前日期)
                 If bitmapMerge IsNot Nothing Then
                     ' Resolution is set here for every format. The PDF branch relies on this,
                     ' since it does not set it again.
@@ -393,6 +394,7 @@ Partial Public Class Scan
                         dirName = dirName
                     End If
                 End If
+                If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & dirName & "\" & 当前日期, vbDirectory) = "" Then MkDir(TextBox文件目录.Text & dirName & "\" & 当前日期)
                 If bitmapMerge IsNot Nothing Then
                     bitmapMerge.SetResolution(Config.XDPI, Config.YDPI)
                 End If
@@ -646,6 +648,7 @@ Partial Public Class Scan
                         dirName = dirName
                     End If
                 End If
+                If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & dirName & "\" & 当前日期, vbDirectory) = "" Then MkDir(TextBox文件目录.Text & dirName & "\" & 当前日期)
                 If bitmapMerge IsNot Nothing Then
                     bitmapMerge.SetResolution(Config.XDPI, Config.YDPI)
                 End If

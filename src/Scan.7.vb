@@ -129,6 +129,7 @@ Partial Public Class Scan
                     End If
                 End If
             End If
+            If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & subDir & "\" & 当前日期, FileAttribute.Directory) = "" Then MkDir(TextBox文件目录.Text & subDir & "\" & 当前日期)
 
             If CAM1_img IsNot Nothing Then
                 ' Only a camera 1600 pixels wide at resolution index 0 gets 166 dpi. Every other
@@ -225,7 +226,9 @@ Partial Public Class Scan
                     End If
                     CAM1_img.Save(fName, ImageFormat.Tiff)
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
+                    CAM1_img.Dispose()
+                    Exit Sub
                 End Try
             ElseIf ComboBox文件类型.SelectedIndex = 3 Then     '保存pdf
                 FileName = FileName + ".pdf"
@@ -241,7 +244,9 @@ Partial Public Class Scan
                     End If
                     CAM1_img.Save(fName, ImageFormat.Png)
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
+                    CAM1_img.Dispose()
+                    Exit Sub
                 End Try
             ElseIf ComboBox文件类型.SelectedIndex = 5 Then     '保存gif
                 FileName = FileName + ".gif"
@@ -252,7 +257,9 @@ Partial Public Class Scan
                     End If
                     CAM1_img.Save(fName, ImageFormat.Gif)
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
+                    CAM1_img.Dispose()
+                    Exit Sub
                 End Try
             End If
 

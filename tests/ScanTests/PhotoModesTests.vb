@@ -159,6 +159,22 @@ Public Class PhotoModesTests
                 End Select
             End Using
         Next
+        ' libgdiplus writes no 8-bit TIFF: a grey tif photo shows the save's error and lists nothing.
+        OnUi(Sub()
+                 Main.ComboBox文件类型.SelectedIndex = 2
+                 Main.GrayCheckBox.Checked = True
+                 Main.ColorCheckBox.Checked = False
+             End Sub)
+        Dim count As Integer = OnUi(Function() Main.ListView1.Items.Count)
+        Dim shown = DocumentTests.Answering(Sub()
+                                                Main.Button主头拍照.PerformClick()
+                                                Dim until = Now.AddSeconds(3)
+                                                While Now < until
+                                                    Application.DoEvents()
+                                                End While
+                                            End Sub)
+        Assert.Equal({"MessageBoxForm"}, shown)
+        Assert.Equal(count, OnUi(Function() Main.ListView1.Items.Count))
         Reset()
     End Sub
 
@@ -317,6 +333,8 @@ Public Class PhotoModesTests
                  Main.TextBox定义文件夹.Text = "own"
              End Sub)
         Assert.Matches("^own/\d{16}\.jpg$", Capture().Single())
+        OnUi(Sub() Main.RadioButton5.Checked = True)
+        Assert.Matches("^own/" & Format(Now, "yyyy-MM-dd") & "/\d{16}\.jpg$", Capture().Single())
         Reset()
     End Sub
 
