@@ -22,6 +22,12 @@ Imports Spire.Pdf.Security
 Partial Public Class RalretraScan
     Inherits System.Windows.Forms.Form
 
+    Private selectedPrintIndex As Integer
+
+    Private Sub ResetSelectedPrintIndex(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
+        selectedPrintIndex = 0
+    End Sub
+
 
     ''' <summary>
     ''' Hit-testing runs in crop mode only; the point is mapped through 坐标变换 for the current
@@ -298,7 +304,7 @@ Partial Public Class RalretraScan
         If Config.PdfEncrypt = 1 And WiseShoot.Visible = False And TimingShot.Visible = False Then
             ' The dialog is shown before path is checked, so a Nothing path still prompts but
             ' writes nothing.
-            InputPassword.ShowDialog()
+            If InputPassword.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return
             Dim doc As PdfDocument = New PdfDocument()
             If (path IsNot Nothing) Then
                 '根据路径加载文件
@@ -339,7 +345,7 @@ Partial Public Class RalretraScan
             pw = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Width
             ph = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Height
 
-            isLandspace = -PrintDialog1.PrinterSettings.DefaultPageSettings.Landscape
+            isLandspace = PrintDialog1.PrinterSettings.DefaultPageSettings.Landscape
             If (isLandspace = True) Then
                 h = pw
                 w = ph
@@ -402,10 +408,11 @@ Partial Public Class RalretraScan
                 TmpbBitmap.Dispose()
             End If
         Else
-            ' Every selected item is drawn onto this same page; HasMorePages is never set.
+            ' Each selected item is printed on its own page; HasMorePages requests the next one.
             ' curitem.Name is used as the file path.
             If ListView1.SelectedItems.Count > 0 Then
-                For Each curitem As ListViewItem In ListView1.SelectedItems
+                If selectedPrintIndex >= ListView1.SelectedItems.Count Then selectedPrintIndex = 0
+                Dim curitem As ListViewItem = ListView1.SelectedItems(selectedPrintIndex)
                     Dim img2print As New Bitmap(curitem.Name)
                     Dim pw As Integer
                     Dim ph As Integer
@@ -416,7 +423,7 @@ Partial Public Class RalretraScan
                     pw = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Width
                     ph = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Height
 
-                    isLandspace = -PrintDialog1.PrinterSettings.DefaultPageSettings.Landscape
+                    isLandspace = PrintDialog1.PrinterSettings.DefaultPageSettings.Landscape
                     If (isLandspace = True) Then
                         h = pw
                         w = ph
@@ -471,7 +478,9 @@ Partial Public Class RalretraScan
                         img2print.Dispose()
                         TmpbBitmap.Dispose()
                     End If
-                Next
+                selectedPrintIndex = selectedPrintIndex + 1
+                e.HasMorePages = selectedPrintIndex < ListView1.SelectedItems.Count
+                If Not e.HasMorePages Then selectedPrintIndex = 0
             End If
         End If
     End Sub
@@ -615,6 +624,7 @@ Partial Public Class RalretraScan
                 End If
             End If
         End If
+        reg_ljbpathconfig.Close()
         Return True
     End Function
     ''' <summary>

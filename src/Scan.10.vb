@@ -707,8 +707,8 @@ Partial Public Class Scan
         ' encrypted.
         If Config.PdfEncrypt = 1 AndAlso Not WiseShoot.Visible And Not TimingShot.Visible Then
             ' The dialog is shown before the path check, so a Nothing path still prompts but
-            ' writes no file.
-            InputPassword.ShowDialog()
+            ' writes no file. A cancelled dialog leaves the file as it is.
+            If InputPassword.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
             Dim doc As New PdfDocument
             If path IsNot Nothing Then
                 doc.LoadFromFile(path)
