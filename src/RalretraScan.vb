@@ -121,14 +121,14 @@ Partial Public Class RalretraScan
     Public Declare Function getbuf2 Lib "ToBlankWhite.dll" (ByVal buf() As Byte, ByVal buf2() As Byte, ByVal w As Integer, ByVal h As Integer) As Integer
     Public Declare Function getbuf2 Lib "KHCAPDLLscan.dll" (ByVal size As Integer) As IntPtr
     Public Declare Function GetDirectionFromBMP Lib "TestDll.dll" (ByVal data() As Byte) As Integer
-    Private Declare Function GetDriveType Lib "kernel32" (ByRef nDrive As String) As Long
+    Private Declare Function GetDriveType Lib "kernel32" (ByRef nDrive As String) As Integer
     ''' <summary>
     ''' A ByVal String on an "A" alias goes to the callee as an ANSI buffer it may write into.
     ''' lpReturnedString must already hold at least nSize characters, for example Space(256) with
     ''' nSize 256. Only the prefix up to the returned count is the value.
     ''' </summary>
     Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Long
+    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
     Public Declare Function getptr Lib "ToBlankWhite.dll" (ByVal status() As Byte) As Integer
     ''' <summary>
     ''' Returns milliseconds since Windows started. Held in an Int32, it turns negative after
