@@ -105,10 +105,33 @@ Partial Public Class Scan
             v_dpi = 215
         End If
 
+        ' is1200, is1300 and is2400 are read from the id argument, the rest from myMainCam.id, and
+        ' is200to500 from mySecCam.id. Set1200or1300 runs right after the first two are known.
+        is1200 = 只判PID功能(id, 1)
+        is1300 = 只判PID功能(id, 3)
+        is2400 = 只判PID功能(id, 6)
+        Set1200or1300()
+        is500to800 = 只判PID功能(myMainCam.id, 2)
+        is500to1000 = 只判PID功能(myMainCam.id, 5)
+        is1300to2000 = 只判PID功能(myMainCam.id, 7)
+        is1300to2200 = 只判PID功能(myMainCam.id, 9)
+        is800to1800 = 只判PID功能(myMainCam.id, 8)
+        is800to2000 = 只判PID功能(myMainCam.id, 18)
+        is800to2500 = 只判PID功能(myMainCam.id, 10)
+        is800to2600 = 只判PID功能(myMainCam.id, 19)
+        is800to2200 = 只判PID功能(myMainCam.id, 21)
+        is800to3000 = 只判PID功能(myMainCam.id, 23)
+        is500to1200 = 只判PID功能(myMainCam.id, 11)
+        is500to1300 = 只判PID功能(myMainCam.id, 12)
+        is500to1400 = 只判PID功能(myMainCam.id, 20)
+        is500to1600 = 只判PID功能(myMainCam.id, 17)
+        is500to2000 = 只判PID功能(myMainCam.id, 22)
+        is800to1500 = 只判PID功能(myMainCam.id, 13)
+        is800to1700 = 只判PID功能(myMainCam.id, 14)
+        is200to500 = 只判PID功能(mySecCam.id, 16)
+
         ' The blocks from here on override the pixel-count result, and a later block overrides an
-        ' earlier one. is1200 and is1300 are refreshed only further down in this method, so this
-        ' block sees the values left by the previous open, or their initial values on the first
-        ' open.
+        ' earlier one.
         If myMainCam.maxWidth = 3264 AndAlso ComboBox主头分辨率.SelectedIndex = 0 Then
             If Config.isE1000 = 1 Then
                 h_dpi = 295
@@ -181,9 +204,6 @@ Partial Public Class Scan
             ReDim CMP_SRC(ImgHeight * ImgWidth)
             ReDim CMP_BUF(ImgHeight * ImgWidth)
             If ImgHeight * ImgWidth = 7990272 Then
-                ' The is800to… flags and is2400, is1200 and is1300 are also updated only after
-                ' previewDeviceA below. Buffer sizing therefore follows the camera flags from the
-                ' previous open.
                 If is800to3000 Then
                     ReDim insertBuf(90136032)
                 ElseIf is800to2600 Then
@@ -265,31 +285,7 @@ Partial Public Class Scan
             InitKeyBoard()
         End If
 
-        ' is1200, is1300 and is2400 are read from the id argument, the rest from myMainCam.id, and
-        ' is200to500 from mySecCam.id. Set1200or1300 runs right after the first two are known.
-        is1200 = 只判PID功能(id, 1)
-        is1300 = 只判PID功能(id, 3)
-        is2400 = 只判PID功能(id, 6)
-        Set1200or1300()
-        is500to800 = 只判PID功能(myMainCam.id, 2)
-        is500to1000 = 只判PID功能(myMainCam.id, 5)
         isCatchImg = 只判PID功能(myMainCam.id, 4)
-        is1300to2000 = 只判PID功能(myMainCam.id, 7)
-        is1300to2200 = 只判PID功能(myMainCam.id, 9)
-        is800to1800 = 只判PID功能(myMainCam.id, 8)
-        is800to2000 = 只判PID功能(myMainCam.id, 18)
-        is800to2500 = 只判PID功能(myMainCam.id, 10)
-        is800to2600 = 只判PID功能(myMainCam.id, 19)
-        is800to2200 = 只判PID功能(myMainCam.id, 21)
-        is800to3000 = 只判PID功能(myMainCam.id, 23)
-        is500to1200 = 只判PID功能(myMainCam.id, 11)
-        is500to1300 = 只判PID功能(myMainCam.id, 12)
-        is500to1400 = 只判PID功能(myMainCam.id, 20)
-        is500to1600 = 只判PID功能(myMainCam.id, 17)
-        is500to2000 = 只判PID功能(myMainCam.id, 22)
-        is800to1500 = 只判PID功能(myMainCam.id, 13)
-        is800to1700 = 只判PID功能(myMainCam.id, 14)
-        is200to500 = 只判PID功能(mySecCam.id, 16)
 
         If isCatchImg Then
             SetCatchImgParameter()
@@ -509,19 +505,19 @@ Partial Public Class Scan
                 ' folder next to the executable and must exist there, or the Cursor constructor
                 ' throws. Clicking inside the frame (9) leaves the cursor unchanged.
                 If dragResize = 1 Or dragResize = 5 Then
-                    myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size4_il.cur")
+                    myCursor = GetCutCursor("size4_il.cur")
                     Me.Cursor = myCursor
 
                 ElseIf dragResize = 2 Or dragResize = 6 Then
-                    myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size1_il.cur")
+                    myCursor = GetCutCursor("size1_il.cur")
                     Me.Cursor = myCursor
 
                 ElseIf dragResize = 3 Or dragResize = 7 Then
-                    myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size3_il.cur")
+                    myCursor = GetCutCursor("size3_il.cur")
                     Me.Cursor = myCursor
 
                 ElseIf dragResize = 4 Or dragResize = 8 Then
-                    myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size2_il.cur")
+                    myCursor = GetCutCursor("size2_il.cur")
                     Me.Cursor = myCursor
 
 
@@ -545,6 +541,17 @@ Partial Public Class Scan
         Me.Cursor = Cursors.Default
     End Sub
 
+    Private cutCursorCache As New Dictionary(Of String, Cursor)
+
+    Private Function GetCutCursor(ByVal fileName As String) As Cursor
+        Dim c As Cursor = Nothing
+        If Not cutCursorCache.TryGetValue(fileName, c) Then
+            c = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\" & fileName)
+            cutCursorCache(fileName) = c
+        End If
+        Return c
+    End Function
+
     Private Sub Panel11_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel11.MouseMove
         If e.Button = Windows.Forms.MouseButtons.Left And 左键按下 Then
             处理鼠标移动(e)
@@ -567,37 +574,37 @@ Partial Public Class Scan
 
 
             If ReX > top_rec.X And ReX < top_rec.X + 4 And ReY > top_rec.Y And ReY < top_rec.Y + 4 Then
-                myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size4_il.cur")
+                myCursor = GetCutCursor("size4_il.cur")
                 Me.Cursor = myCursor
 
             ElseIf ReX > TopRight_rec.X And ReX < TopRight_rec.X + 4 And ReY > TopRight_rec.Y And ReY < TopRight_rec.Y + 4 Then
-                myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size1_il.cur")
+                myCursor = GetCutCursor("size1_il.cur")
                 Me.Cursor = myCursor
 
             ElseIf ReX > Right_rec.X And ReX < Right_rec.X + 4 And ReY > Right_rec.Y And ReY < Right_rec.Y + 4 Then
-                myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size3_il.cur")
+                myCursor = GetCutCursor("size3_il.cur")
                 Me.Cursor = myCursor
 
             ElseIf ReX > BottomRight_rec.X And ReX < BottomRight_rec.X + 4 And ReY > BottomRight_rec.Y And ReY < BottomRight_rec.Y + 4 Then
-                myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size2_il.cur")
+                myCursor = GetCutCursor("size2_il.cur")
                 Me.Cursor = myCursor
 
             ElseIf ReX > Bottom_rec.X And ReX < Bottom_rec.X + 4 And ReY > Bottom_rec.Y And ReY < Bottom_rec.Y + 4 Then
-                myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size4_il.cur")
+                myCursor = GetCutCursor("size4_il.cur")
                 Me.Cursor = myCursor
 
             ElseIf ReX > BottomLeft_rec.X And ReX < BottomLeft_rec.X + 4 And ReY > BottomLeft_rec.Y And ReY < BottomLeft_rec.Y + 4 Then
-                myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size1_il.cur")
+                myCursor = GetCutCursor("size1_il.cur")
                 Me.Cursor = myCursor
 
 
             ElseIf ReX > Left_rec.X And ReX < Left_rec.X + 4 And ReY > Left_rec.Y And ReY < Left_rec.Y + 4 Then
-                myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size3_il.cur")
+                myCursor = GetCutCursor("size3_il.cur")
                 Me.Cursor = myCursor
 
 
             ElseIf ReX > TopLeft_rec.X And ReX < TopLeft_rec.X + 4 And ReY > TopLeft_rec.Y And ReY < TopLeft_rec.Y + 4 Then
-                myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\size2_il.cur")
+                myCursor = GetCutCursor("size2_il.cur")
                 Me.Cursor = myCursor
 
             ElseIf (ReX > RcDraw.X And ReX < RcDraw.X + RcDraw.Width And ReY > RcDraw.Y And ReY < RcDraw.Y + RcDraw.Height) Then
@@ -605,7 +612,7 @@ Partial Public Class Scan
                 Me.Cursor = myCursor
             Else
 
-                myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\cross_il.cur")
+                myCursor = GetCutCursor("cross_il.cur")
                 Me.Cursor = myCursor
 
 
@@ -621,7 +628,7 @@ Partial Public Class Scan
         End With
 
         If isCut And isDragRcDraw = False Then
-            myCursor = New Cursor(My.Application.Info.DirectoryPath & "\Cursors\cross_il.cur")
+            myCursor = GetCutCursor("cross_il.cur")
             Me.Cursor = myCursor
 
             ' Normalise the frame to a top-left origin with positive size. When point1 is above
@@ -709,18 +716,19 @@ Partial Public Class Scan
             ' The dialog is shown before the path check, so a Nothing path still prompts but
             ' writes no file. A cancelled dialog leaves the file as it is.
             If InputPassword.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
-            Dim doc As New PdfDocument
-            If path IsNot Nothing Then
-                doc.LoadFromFile(path)
-                doc.Security.KeySize = PdfEncryptionKeySize.Key256Bit
-                doc.Security.OwnerPassword = "e-iceblue"
-                doc.Security.UserPassword = InputPassword.PasswordStr
-                ' A reader opening the file with the user password is allowed only to print and
-                ' copy content.
-                doc.Security.Permissions = PdfPermissionsFlags.Print Or PdfPermissionsFlags.CopyContent
-                ' Saves over the source file.
-                doc.SaveToFile(path, FileFormat.PDF)
-            End If
+            Using doc As New PdfDocument
+                If path IsNot Nothing Then
+                    doc.LoadFromFile(path)
+                    doc.Security.KeySize = PdfEncryptionKeySize.Key256Bit
+                    doc.Security.OwnerPassword = "e-iceblue"
+                    doc.Security.UserPassword = InputPassword.PasswordStr
+                    ' A reader opening the file with the user password is allowed only to print and
+                    ' copy content.
+                    doc.Security.Permissions = PdfPermissionsFlags.Print Or PdfPermissionsFlags.CopyContent
+                    ' Saves over the source file.
+                    doc.SaveToFile(path, FileFormat.PDF)
+                End If
+            End Using
         End If
     End Sub
 #End Region

@@ -245,7 +245,7 @@ Partial Public Class Scan
                 RcDraw.Height = 1
                 ' If the cursor file cannot be loaded, the constructor throws after isCut and
                 ' bm_缓存 are already set.
-                myCursor = New System.Windows.Forms.Cursor(My.Application.Info.DirectoryPath + "\Cursors\cross_il.cur")
+                myCursor = GetCutCursor("cross_il.cur")
                 Me.Cursor = myCursor
             End If
         End If

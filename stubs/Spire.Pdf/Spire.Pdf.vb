@@ -1,5 +1,5 @@
 ' Stand-in for the Spire.Pdf library, which no registry here serves: only the types and members that
-' Scan's PdfEncrypt calls (load a PDF, set its security, save it). The PDF work is handed on to PDFsharp.
+' Scan's PdfEncrypt calls (load a PDF, set its security, save it, release it). The PDF work is handed on to PDFsharp.
 Imports PdfSharp.Pdf.IO
 
 Namespace Spire.Pdf
@@ -8,6 +8,7 @@ Namespace Spire.Pdf
     End Enum
 
     Public Class PdfDocument
+        Implements IDisposable
         Private doc As PdfSharp.Pdf.PdfDocument
         Public ReadOnly Property Security As New Security.PdfSecurity
 
@@ -29,6 +30,10 @@ Namespace Spire.Pdf
             settings.PermitFormsFill = False
             settings.PermitAssembleDocument = False
             doc.Save(path)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If doc IsNot Nothing Then doc.Dispose()
         End Sub
     End Class
 End Namespace
