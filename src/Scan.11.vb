@@ -337,6 +337,7 @@ Partial Public Class Scan
                 End If
             End If
         End If
+        subkey.Close()
         Return True
     End Function
     Private Sub RealitySize()
@@ -497,7 +498,7 @@ Partial Public Class Scan
     ''' </summary>
     Public Function SaveMultipage(ByVal pathList As System.Collections.Generic.List(Of String), _
                                   ByVal location As String) As Boolean
-        Dim bmmp As Bitmap
+        Dim bmmp As Bitmap = Nothing
         Dim ii As Integer = 0
         Dim encoderparameters As EncoderParameters
         Dim imagePar As ImageCodecInfo
@@ -529,6 +530,7 @@ Partial Public Class Scan
 
                     bmm = CType(Image.FromFile(pathList(ii)), Bitmap)
                     bmmp.SaveAdd(bmm, encoderparameters)
+                    bmm.Dispose()
                     ii = (ii + 1)
                 Loop
 
@@ -540,6 +542,10 @@ Partial Public Class Scan
             Return (True)
         Catch ex As Exception
             Return (False)
+        Finally
+            If bmmp IsNot Nothing Then
+                bmmp.Dispose()
+            End If
         End Try
     End Function
 
