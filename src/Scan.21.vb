@@ -36,9 +36,9 @@ Partial Public Class Scan
 
             '新添加的间隔
             Dim space As Integer = 0
-            ' An empty box means no gap. Text that is not an integer makes CInt throw.
+            ' An empty box means no gap. Text that is not an integer also gives no gap.
             If TextBox手动合并间隔.Text.Length > 0 Then
-                space = CInt(TextBox手动合并间隔.Text)
+                If Not Integer.TryParse(TextBox手动合并间隔.Text, space) Then space = 0
             End If
             手动合并图片垂直(pdfPathList.Count, pdfPathList, space, oddnum)
         Else
@@ -125,6 +125,9 @@ Partial Public Class Scan
                     tmpViewList.Add(lvim)
                 Next
 
+                For Each oldImg As Image In tmpImgList
+                    oldImg.Dispose()
+                Next
                 tmpImgList.Clear()
                 ' Moving up: the copy is inserted at the target, which shifts the original to
                 ' danqian + 1, and that slot is then removed. With five items, moving 3 onto 1
@@ -141,6 +144,7 @@ Partial Public Class Scan
                         End If
                         tmpImgList.Add(ImageList1.Images(indexl))
                     Next
+                    CType(tmpImgList(danqian + 1), Image).Dispose()
                     tmpImgList.RemoveAt(danqian + 1)
                 Else
                     ' Moving down: the copy goes in after the target, so the original still sits
@@ -154,6 +158,7 @@ Partial Public Class Scan
                             tmpImgList.Add(ImageList1.Images(danqian))
                         End If
                     Next
+                    CType(tmpImgList(danqian), Image).Dispose()
                     tmpImgList.RemoveAt(danqian)
                 End If
                 ImageList1.Images.Clear()
@@ -266,7 +271,7 @@ Partial Public Class Scan
 
             ocrImgPath = ocrPathInput
         Next
-        If FileType = "pdf" Then
+        If LCase(FileType) = "pdf" Then
             If ComboBox语言.SelectedIndex = 0 Then
                 MsgBox("拍照图片不能是PDF")
             ElseIf ComboBox语言.SelectedIndex = 1 Then
@@ -344,9 +349,11 @@ Partial Public Class Scan
     Private Sub OcrDoData()
 
         Dim initRe As Integer = InitOcrFun
-        ' A zero result from InitOcrFun ends the thread here, before recognition and before the UI
-        ' callback.
+        ' A zero result from InitOcrFun ends the thread here, after clearing the working flag and
+        ' hiding the wait form, before recognition and before the UI callback.
         If initRe = 0 Then
+            isOCRworking = False
+            Invoke(New MethodInvoker(Sub() WaitForm.Hide()))
             Return
         End If
 

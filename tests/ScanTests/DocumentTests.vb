@@ -129,6 +129,36 @@ Public Class DocumentTests
     End Sub
 
     <Fact>
+    Public Sub DraggingAnItemMovesItWithItsThumbnail()
+        Start()
+        Dim r = Picture("drag-r.png", Color.Red), g = Picture("drag-g.png", Color.Green), b = Picture("drag-b.png", Color.Blue)
+        Load(r, g, b)
+        Dim n = OnUi(Function() Main.ListView1.Items.Count) - 3
+        Dim drop = Sub(source As Integer, target As Integer)
+                       OnUi(Sub()
+                                Dim lv = Main.ListView1
+                                Dim at = lv.PointToScreen(lv.Items(target).Bounds.Location + New Size(5, 5))
+                                GetType(Scan.Scan).GetMethod("ListView1_DragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main,
+                                    {lv, New DragEventArgs(New DataObject(lv.Items(source)), 0, at.X, at.Y, DragDropEffects.All, DragDropEffects.Move)})
+                            End Sub)
+                   End Sub
+        Dim colour = Function(c As Color) If(c.R > 200, "R", If(c.G > 100, "G", "B"))
+        Dim thumbs = Function() OnUi(Function() String.Concat(Enumerable.Range(n, Main.ImageList1.Images.Count - n).Select(Function(i) colour(CType(Main.ImageList1.Images(i), Bitmap).GetPixel(50, 37)))))
+        drop(n + 2, n)
+        Assert.Equal({b, r, g}, Names().Skip(n))
+        Assert.Equal("BRG", thumbs())
+        drop(n, n + 2)
+        Assert.Equal({r, g, b}, Names().Skip(n))
+        Assert.Equal("RGB", thumbs())
+        ' after a delete, which rebuilds the lists as well
+        SelectOnly(r)
+        OnUi(Sub() Main.删除ToolStripMenuItem.PerformClick())
+        drop(n + 1, n)
+        Assert.Equal({b, g}, Names().Skip(n))
+        Assert.Equal("BG", thumbs())
+    End Sub
+
+    <Fact>
     Public Sub RenameToAnExistingNameChangesNothing()
         Start()
         Dim a = Picture("clash-a.png", Color.Red), b = Picture("clash-b.png", Color.Blue)
