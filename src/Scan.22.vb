@@ -238,46 +238,48 @@ Partial Public Class Scan
         ' UI thread.
         Me.Invoke(New ThreadUiRefrehButton录像(AddressOf RefrehButton录像), 5)
 
-        If change = 1 Then
+        Me.Invoke(New MethodInvoker(Sub()
+            If change = 1 Then
 
-            If ComboBox语言.SelectedIndex = 0 Then
-                MsgBox("OCR识别成功," + modusname)
-            ElseIf ComboBox语言.SelectedIndex = 1 Then
-                MsgBox("OCR識別成功," + modusname)
-            ElseIf ComboBox语言.SelectedIndex = 2 Then
-                MsgBox("OCR recognizes successfully," + modusname)
-            ElseIf ComboBox语言.SelectedIndex = 3 Then
-                MsgBox("OCRの認識に成功しました," + modusname)
-            ElseIf ComboBox语言.SelectedIndex = 4 Then
-                MsgBox("Reconnaissance OCR réussie," + modusname)
-            ElseIf ComboBox语言.SelectedIndex = 5 Then
-                MsgBox("OCR-Identifikation erfolgreich," + modusname)
-            ElseIf ComboBox语言.SelectedIndex = 6 Then
-                MsgBox("OCR riconosce con successo, ")
-            ElseIf ComboBox语言.SelectedIndex = 7 Then
-                MsgBox("Reconocimiento OCR exitoso, ")
+                If ComboBox语言.SelectedIndex = 0 Then
+                    MsgBox("OCR识别成功," + modusname)
+                ElseIf ComboBox语言.SelectedIndex = 1 Then
+                    MsgBox("OCR識別成功," + modusname)
+                ElseIf ComboBox语言.SelectedIndex = 2 Then
+                    MsgBox("OCR recognizes successfully," + modusname)
+                ElseIf ComboBox语言.SelectedIndex = 3 Then
+                    MsgBox("OCRの認識に成功しました," + modusname)
+                ElseIf ComboBox语言.SelectedIndex = 4 Then
+                    MsgBox("Reconnaissance OCR réussie," + modusname)
+                ElseIf ComboBox语言.SelectedIndex = 5 Then
+                    MsgBox("OCR-Identifikation erfolgreich," + modusname)
+                ElseIf ComboBox语言.SelectedIndex = 6 Then
+                    MsgBox("OCR riconosce con successo, ")
+                ElseIf ComboBox语言.SelectedIndex = 7 Then
+                    MsgBox("Reconocimiento OCR exitoso, ")
+
+                End If
+            Else
+                If ComboBox语言.SelectedIndex = 0 Then
+                    MsgBox("OCR识别失败")
+                ElseIf ComboBox语言.SelectedIndex = 1 Then
+                    MsgBox("OCR識別失敗")
+                ElseIf ComboBox语言.SelectedIndex = 2 Then
+                    MsgBox("OCR fails")
+                ElseIf ComboBox语言.SelectedIndex = 3 Then
+                    MsgBox("OCRの識別に失敗しました")
+                ElseIf ComboBox语言.SelectedIndex = 4 Then
+                    MsgBox("Échec de la reconnaissance ocr")
+                ElseIf ComboBox语言.SelectedIndex = 5 Then
+                    MsgBox("OCR-Identifikation fehlgeschlagen")
+                ElseIf ComboBox语言.SelectedIndex = 6 Then
+                    MsgBox("OCR non riuscita ")
+                ElseIf ComboBox语言.SelectedIndex = 7 Then
+                    MsgBox("Fallo OCR ")
+                End If
 
             End If
-        Else
-            If ComboBox语言.SelectedIndex = 0 Then
-                MsgBox("OCR识别失败")
-            ElseIf ComboBox语言.SelectedIndex = 1 Then
-                MsgBox("OCR識別失敗")
-            ElseIf ComboBox语言.SelectedIndex = 2 Then
-                MsgBox("OCR fails")
-            ElseIf ComboBox语言.SelectedIndex = 3 Then
-                MsgBox("OCRの識別に失敗しました")
-            ElseIf ComboBox语言.SelectedIndex = 4 Then
-                MsgBox("Échec de la reconnaissance ocr")
-            ElseIf ComboBox语言.SelectedIndex = 5 Then
-                MsgBox("OCR-Identifikation fehlgeschlagen")
-            ElseIf ComboBox语言.SelectedIndex = 6 Then
-                MsgBox("OCR non riuscita ")
-            ElseIf ComboBox语言.SelectedIndex = 7 Then
-                MsgBox("Fallo OCR ")
-            End If
-
-        End If
+        End Sub))
 
 
     End Sub
@@ -321,7 +323,7 @@ Partial Public Class Scan
         ' For example, "300" is stored, while "10", "9" and "1200" put the saved value back into
         ' the box.
         If (TextBoxXDPI.TextLength = 3 Or TextBoxXDPI.TextLength = 2) Then
-            xDPI = TextBoxXDPI.Text
+            Int32.TryParse(TextBoxXDPI.Text, xDPI)
             If xDPI > 10 And xDPI < 801 Then
                 Config.XDPI = xDPI
             Else
@@ -334,7 +336,7 @@ Partial Public Class Scan
         Dim yDPI As Int32
         ' This follows the same 11 to 800 rule as the horizontal resolution.
         If (TextBoxYDPI.TextLength = 3 Or TextBoxYDPI.TextLength = 2) Then
-            yDPI = TextBoxYDPI.Text
+            Int32.TryParse(TextBoxYDPI.Text, yDPI)
             If yDPI > 10 And yDPI < 801 Then
                 Config.YDPI = yDPI
             Else
