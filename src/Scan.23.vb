@@ -530,7 +530,7 @@ Partial Public Class Scan
     Private Function CheckA3OrA4() As Integer
         Dim rectWidth As Integer
         Dim rectHeigh As Integer
-        Dim rectAngle As Integer
+        Dim rectAngle As Double
         Dim rectSquare As Integer
         Dim rectAgrgeH As Integer
         Dim rectAgrgeW As Integer
@@ -596,7 +596,7 @@ Partial Public Class Scan
         End If
         ' Share of the frame the sheet covers, as a whole percent. For example, a 1632*1224 sheet
         ' in a 3264*2448 frame gives 1632*1224*100/(3264*2448) = 25.
-        rectSquare = rectHeigh * rectWidth * 100 / (myMainCam.width * myMainCam.height)
+        rectSquare = CDbl(rectHeigh) * rectWidth * 100 / (myMainCam.width * myMainCam.height)
 
         If rectSquare > 0 Then
 
