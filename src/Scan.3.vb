@@ -647,7 +647,7 @@ Partial Public Class Scan
         Else
             ' A DPI value is accepted only with 2 or 3 characters and within 11 to 800. Otherwise
             ' the box reverts to the current setting.
-            If TextBoxXDPI.TextLength = 3 Or TextBoxXDPI.TextLength = 2 Then
+            If (TextBoxXDPI.TextLength = 3 Or TextBoxXDPI.TextLength = 2) AndAlso IsNumeric(TextBoxXDPI.Text) Then
                 Dim vdpi As Integer
                 vdpi = TextBoxXDPI.Text
                 If vdpi > 10 And vdpi < 801 Then
@@ -658,7 +658,7 @@ Partial Public Class Scan
             Else
                 TextBoxXDPI.Text = Config.XDPI
             End If
-            If TextBoxYDPI.TextLength = 3 Or TextBoxYDPI.TextLength = 2 Then
+            If (TextBoxYDPI.TextLength = 3 Or TextBoxYDPI.TextLength = 2) AndAlso IsNumeric(TextBoxYDPI.Text) Then
                 Dim vdpi As Integer
                 vdpi = TextBoxYDPI.Text
                 If vdpi > 10 And vdpi < 801 Then

@@ -175,7 +175,7 @@ Partial Public Class Scan
 
         ' Only two- or three-character entries are parsed. Values 11–800 are stored. Anything
         ' else, including 10 or 801, puts the stored DPI back into the box.
-        If TextBoxXDPI.TextLength = 3 Or TextBoxXDPI.TextLength = 2 Then
+        If (TextBoxXDPI.TextLength = 3 Or TextBoxXDPI.TextLength = 2) AndAlso IsNumeric(TextBoxXDPI.Text) Then
             Dim dpi As Integer = CInt(TextBoxXDPI.Text)
             If dpi > 10 And dpi < 801 Then
                 Config.XDPI = dpi
@@ -186,7 +186,7 @@ Partial Public Class Scan
             TextBoxXDPI.Text = Config.XDPI
         End If
 
-        If TextBoxYDPI.TextLength = 3 Or TextBoxYDPI.TextLength = 2 Then
+        If (TextBoxYDPI.TextLength = 3 Or TextBoxYDPI.TextLength = 2) AndAlso IsNumeric(TextBoxYDPI.Text) Then
             Dim dpi As Integer = CInt(TextBoxYDPI.Text)
             If dpi > 10 And dpi < 801 Then
                 Config.YDPI = dpi
