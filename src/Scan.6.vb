@@ -293,9 +293,9 @@ Partial Public Class Scan
                 timep.Y = (bmp1.Height - h2 - 5) - CInt(Math.Round((bmp1.Height - h2 - 5) / 100 * Me.mWaterMark.offsetY))
             Else
                 ' With both lines present, the space for both texts plus a 2 px gap is kept clear
-                ' of the edge. The time line is drawn h2 + 2 below the watermark text.
+                ' of the edge. The time line starts hwater + 2 below the top of the watermark text.
                 waterp.Y = (bmp1.Height - hwater - h2 - 2 - 5) - CInt(Math.Round((bmp1.Height - hwater - h2 - 2 - 5) / 100 * Me.mWaterMark.offsetY))
-                timep.Y = waterp.Y + h2 + 2
+                timep.Y = waterp.Y + hwater + 2
             End If
         End If
 
@@ -358,6 +358,9 @@ Partial Public Class Scan
         ' The graphics object must be disposed before bmp2 is returned, and bmp1 must be released
         ' after the last DrawImage.
         g.Dispose()
+        myfont.Dispose()
+        myfont2.Dispose()
+        mybruse.Dispose()
         bmp1.Dispose()
         bmp1 = bmp2
 
@@ -405,7 +408,9 @@ Partial Public Class Scan
             Dim str As Byte() = System.Text.Encoding.GetEncoding("gb2312").GetBytes(path)
             DelBackColor(str)
             Dim fs As New FileStream(path, FileMode.Open, FileAccess.Read)
-            tbmp = System.Drawing.Image.FromStream(fs, False)
+            Using src As System.Drawing.Image = System.Drawing.Image.FromStream(fs, False)
+                tbmp = New Bitmap(src)
+            End Using
             fs.Flush()
             fs.Close()
         End If
