@@ -211,11 +211,13 @@ Partial Public Class Scan
                     If Config.isMirrorBitmap = 1 Then
                         CAM1_img = BitmapMirror(CAM1_img)
                     End If
-                    ' A failed save is ignored here; the thumbnail and list entry are still added
-                    ' with this path.
+                    ' A failed save ends the capture here; no thumbnail, list entry or counter
+                    ' update follows.
                     CAM1_img.Save(fName, ImageFormat.Bmp)
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
+                    CAM1_img.Dispose()
+                    Exit Sub
                 End Try
             ElseIf ComboBox文件类型.SelectedIndex = 2 Then     '保存TIFF
                 FileName = FileName + ".tif"
