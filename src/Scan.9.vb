@@ -121,6 +121,7 @@ Partial Public Class Scan
             t = t + 1
         Next
         bmp.UnlockBits(data)
+        bmp.Dispose()
         ibuf = buf
     End Sub
     Private Function GetPalette() As System.Drawing.Imaging.ColorPalette
