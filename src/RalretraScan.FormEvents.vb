@@ -257,7 +257,7 @@ Partial Public Class RalretraScan
         PrintDocument1 = New Printing.PrintDocument
         initdll()
 
-        隐藏自动对焦按键()
+        显示自动对焦按键()
 
         If CheckICModuel() = True Then
             ToolStripButton身份证.Visible = True

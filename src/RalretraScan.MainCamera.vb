@@ -591,7 +591,7 @@ Partial Public Class RalretraScan
 
 
         Me.Panel2.Focus()
-        隐藏自动对焦按键()
+        显示自动对焦按键()
 
     End Sub
 

@@ -454,7 +454,7 @@ Partial Public Class Scan
         End If
 
         Panel2.Focus()
-        隐藏自动对焦按键()
+        显示自动对焦按键()
     End Sub
 
 

@@ -741,7 +741,7 @@ Partial Public Class Scan
         ' handler onto that instance.
         PrintDocument1 = New System.Drawing.Printing.PrintDocument()
         initdll()
-        隐藏自动对焦按键()
+        显示自动对焦按键()
         If CheckICModuel() Then
             ToolStripButton身份证.Visible = True
         Else

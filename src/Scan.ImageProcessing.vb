@@ -245,7 +245,7 @@ Partial Public Class Scan
         End If
     End Sub
 
-    Private Sub 隐藏自动对焦按键()
+    Private Sub 显示自动对焦按键()
         ToolStripButtonFocus.Visible = True
     End Sub
 
