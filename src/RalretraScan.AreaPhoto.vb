@@ -251,7 +251,6 @@ Partial Public Class RalretraScan
                         MkDir(fullmaindir)
                     End If
 
-                    rstr = rstr
                 End If
             End If
 

@@ -338,7 +338,6 @@ Partial Public Class RalretraScan
                 If Config.命名方式 = 5 AndAlso Dir(mmydir0 & "\" & 当前日期, vbDirectory) = "" Then
                     MkDir(mmydir0 & "\" & 当前日期)
                 End If
-                mydir0 = mydir0
             End If
         End If
         If (irmCombines IsNot Nothing) Then

@@ -224,7 +224,6 @@ Partial Public Class RalretraScan
                                 If Dir(dirPath, FileAttribute.Directory) = "" Then
                                     MkDir(dirPath)
                                 End If
-                                fname1 = fname1
                             End If
                         End If
                         If rotate_map IsNot Nothing Then

@@ -216,7 +216,6 @@ Partial Public Class RalretraScan
                 Dim preDir As String = TextBox文件目录.Text + folder_path
                 If Dir(preDir, FileAttribute.Directory) = "" Then MkDir(preDir)
                 If Config.命名方式 = 5 AndAlso Dir(preDir + "\" + 当前日期, FileAttribute.Directory) = "" Then MkDir(preDir + "\" + 当前日期)
-                folder_path = folder_path
             End If
         End If
         If Not bmp Is Nothing Then

@@ -120,7 +120,6 @@ Partial Public Class RalretraScan
                     Dim dirname As String = TextBox文件目录.Text & sdir1
                     If Dir(dirname, vbDirectory) = vbNullString Then MkDir(dirname)
                     If Config.命名方式 = 5 AndAlso Dir(dirname & "\" & 当前日期, vbDirectory) = vbNullString Then MkDir(dirname & "\" & 当前日期)
-                    sdir1 = sdir1
                 End If
             End If
 

@@ -258,7 +258,6 @@ Partial Public Class Scan
                         MkDir(dirpath)
                     End If
 
-                    foldername = foldername
 
                 End If
             End If

@@ -182,7 +182,6 @@ Partial Public Class Scan
                                 If Dir(FilePath, FileAttribute.Directory) = "" Then
                                     MkDir(FilePath)
                                 End If
-                                纸张文件夹 = 纸张文件夹
                             End If
                         End If
 

@@ -371,7 +371,6 @@ Partial Public Class Scan
                 If Dir(da, vbDirectory) = "" Then
                     MkDir(da)
                 End If
-                dirstr = dirstr
             End If
         End If
 

@@ -150,7 +150,6 @@ Partial Public Class Scan
                         If Dir(strDir, vbDirectory) = "" Then
                             MkDir(strDir)
                         End If
-                        dirName = dirName
                     End If
                 End If
                 If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & dirName & "\" & 当前日期, vbDirectory) = "" Then MkDir(TextBox文件目录.Text & dirName & "\" & 当前日期)
@@ -391,7 +390,6 @@ Partial Public Class Scan
                         If Dir(strDir, vbDirectory) = "" Then
                             MkDir(strDir)
                         End If
-                        dirName = dirName
                     End If
                 End If
                 If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & dirName & "\" & 当前日期, vbDirectory) = "" Then MkDir(TextBox文件目录.Text & dirName & "\" & 当前日期)
@@ -645,7 +643,6 @@ Partial Public Class Scan
                         If Dir(strDir, vbDirectory) = "" Then
                             MkDir(strDir)
                         End If
-                        dirName = dirName
                     End If
                 End If
                 If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & dirName & "\" & 当前日期, vbDirectory) = "" Then MkDir(TextBox文件目录.Text & dirName & "\" & 当前日期)

@@ -111,7 +111,6 @@ Partial Public Class Scan
                     If Dir(dirs, FileAttribute.Directory) = "" Then
                         MkDir(dirs)
                     End If
-                    subDir = subDir
                 End If
             End If
             ' When both are set, the ID card folder replaces the custom folder, because subDir is

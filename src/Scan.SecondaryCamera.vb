@@ -382,7 +382,6 @@ Partial Public Class Scan
                 If PathFolder2 = "" Then
                     MkDir(FilePathFolder2)
                 End If
-                firstDirForSec = firstDirForSec
             End If
         End If
 
