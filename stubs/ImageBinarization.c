@@ -58,7 +58,7 @@ int DelBackColor2(unsigned char *buf, int w, int h)
 /* Bilinear resize of the 24bpp w*h image at src into dst, w2*h2 (stride 3*w2). */
 int ImageInsert(const unsigned char *src, unsigned char *dst, int w, int h, int w2, int h2)
 {
-    if (!src || !dst || w <= 0 || h <= 0) /* the caller can pass Nothing and 0x0 (CONTRACTS §5.1) */
+    if (!src || !dst || w <= 0 || h <= 0) /* the caller can pass Nothing and 0x0 */
         return 0;
     for (int y = 0; y < h2; y++) {
         float fy = (y + 0.5f) * h / h2 - 0.5f;

@@ -1,4 +1,4 @@
-''' <summary>The secondary camera (J8): its photo and its merge into the main photo.</summary>
+''' <summary>The secondary camera: its photo and its merge into the main photo.</summary>
 <Collection("App")>
 Public Class SecondaryTests
     ''' <summary>Opens the secondary camera on a plain blue frame, as ticking its box does.</summary>

@@ -1,4 +1,4 @@
-''' <summary>Merge shooting, ID-card copy, timed and smart shooting (J16-J19).</summary>
+''' <summary>Merge shooting, ID-card copy, timed and smart shooting.</summary>
 <Collection("App")>
 Public Class ShootingTests
     Private Shared ReadOnly Page As String = Path.Combine(Frames, "a.bmp")
