@@ -125,7 +125,7 @@ Partial Public Class Scan
                     tmpViewList.Add(lvim)
                 Next
 
-                For Each oldImg As Image In tmpImgList
+                For Each oldImg As Bitmap In tmpImgList
                     oldImg.Dispose()
                 Next
                 tmpImgList.Clear()
@@ -144,7 +144,7 @@ Partial Public Class Scan
                         End If
                         tmpImgList.Add(ImageList1.Images(indexl))
                     Next
-                    CType(tmpImgList(danqian + 1), Image).Dispose()
+                    tmpImgList(danqian + 1).Dispose()
                     tmpImgList.RemoveAt(danqian + 1)
                 Else
                     ' Moving down: the copy goes in after the target, so the original still sits
@@ -158,7 +158,7 @@ Partial Public Class Scan
                             tmpImgList.Add(ImageList1.Images(danqian))
                         End If
                     Next
-                    CType(tmpImgList(danqian), Image).Dispose()
+                    tmpImgList(danqian).Dispose()
                     tmpImgList.RemoveAt(danqian)
                 End If
                 ImageList1.Images.Clear()
