@@ -23,37 +23,37 @@ Partial Public Class RalretraScan
             If pathList.Count() = 1 Then
 
                 Using bitmap0 As Bitmap = Image.FromFile(CType(pathList(0), String))
-                Dim blen As EncoderParameters = New EncoderParameters(1)
-                blen.Param(0) = New EncoderParameter(Encoder.Compression, 2)
-                bitmap0.Save(location, Info, blen)
+                    Dim blen As EncoderParameters = New EncoderParameters(1)
+                    blen.Param(0) = New EncoderParameter(Encoder.Compression, CType(EncoderValue.CompressionLZW, Int64))
+                    bitmap0.Save(location, Info, blen)
                 End Using
 
             Else
                 If pathList.Count() > 1 Then
 
                     Dim parameters As EncoderParameters = New EncoderParameters(2)
-                    parameters.Param(0) = New EncoderParameter(Encoder.SaveFlag, 18)
-                    parameters.Param(1) = New EncoderParameter(Encoder.Compression, 2)
+                    parameters.Param(0) = New EncoderParameter(Encoder.SaveFlag, CType(EncoderValue.MultiFrame, Int64))
+                    parameters.Param(1) = New EncoderParameter(Encoder.Compression, CType(EncoderValue.CompressionLZW, Int64))
                     Dim pages As Integer
 
                     Using bitmap0 As Bitmap = Image.FromFile(CType(pathList(0), String))
-                    ' The first page must be saved with the multi-frame parameters before any
-                    ' SaveAdd call, because every later page is appended to bitmap0.
-                    bitmap0.Save(location, Info, parameters)
-                    pages = pathList.Count() - 1
-                    lp = 1
-                    While lp <= pages
-                        parameters.Param(0) = New EncoderParameter(Encoder.SaveFlag, 23)
-                        parameters.Param(1) = New EncoderParameter(Encoder.Compression, 2)
-                        Using bitmapN As Bitmap = Image.FromFile(CType(pathList(lp), String))
-                        bitmap0.SaveAdd(bitmapN, parameters)
-                        End Using
-                        lp = lp + 1
-                    End While
-                    ' This SaveAdd without an image must run last. No page can be appended after
-                    ' it.
-                    parameters.Param(0) = New EncoderParameter(Encoder.SaveFlag, 20)
-                    bitmap0.SaveAdd(parameters)
+                        ' The first page must be saved with the multi-frame parameters before any
+                        ' SaveAdd call, because every later page is appended to bitmap0.
+                        bitmap0.Save(location, Info, parameters)
+                        pages = pathList.Count() - 1
+                        lp = 1
+                        While lp <= pages
+                            parameters.Param(0) = New EncoderParameter(Encoder.SaveFlag, CType(EncoderValue.FrameDimensionPage, Int64))
+                            parameters.Param(1) = New EncoderParameter(Encoder.Compression, CType(EncoderValue.CompressionLZW, Int64))
+                            Using bitmapN As Bitmap = Image.FromFile(CType(pathList(lp), String))
+                                bitmap0.SaveAdd(bitmapN, parameters)
+                            End Using
+                            lp = lp + 1
+                        End While
+                        ' This SaveAdd without an image must run last. No page can be appended after
+                        ' it.
+                        parameters.Param(0) = New EncoderParameter(Encoder.SaveFlag, CType(EncoderValue.Flush, Int64))
+                        bitmap0.SaveAdd(parameters)
                     End Using
 
                 End If
