@@ -413,71 +413,71 @@ Partial Public Class RalretraScan
             If ListView1.SelectedItems.Count > 0 Then
                 If selectedPrintIndex >= ListView1.SelectedItems.Count Then selectedPrintIndex = 0
                 Dim curitem As ListViewItem = ListView1.SelectedItems(selectedPrintIndex)
-                    Dim img2print As New Bitmap(curitem.Name)
-                    Dim pw As Integer
-                    Dim ph As Integer
-                    Dim x As Integer
-                    Dim y As Integer
-                    Dim isLandspace As Short
+                Dim img2print As New Bitmap(curitem.Name)
+                Dim pw As Integer
+                Dim ph As Integer
+                Dim x As Integer
+                Dim y As Integer
+                Dim isLandspace As Short
 
-                    pw = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Width
-                    ph = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Height
+                pw = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Width
+                ph = PrintDialog1.PrinterSettings.DefaultPageSettings.PaperSize.Height
 
-                    isLandspace = PrintDialog1.PrinterSettings.DefaultPageSettings.Landscape
-                    If (isLandspace = True) Then
-                        h = pw
-                        w = ph
+                isLandspace = PrintDialog1.PrinterSettings.DefaultPageSettings.Landscape
+                If (isLandspace = True) Then
+                    h = pw
+                    w = ph
+                Else
+                    w = pw
+                    h = ph
+                End If
+                '等比例缩放
+                If print_type = 1 Then
+                    If img2print.Width < w And img2print.Height < h Then
+                        h1 = img2print.Width
+                        w1 = img2print.Height
                     Else
-                        w = pw
-                        h = ph
-                    End If
-                    '等比例缩放
-                    If print_type = 1 Then
-                        If img2print.Width < w And img2print.Height < h Then
-                            h1 = img2print.Width
-                            w1 = img2print.Height
+                        If img2print.Width / img2print.Height >= w / h Then
+                            h1 = w
+                            w1 = w * img2print.Height / img2print.Width
                         Else
-                            If img2print.Width / img2print.Height >= w / h Then
-                                h1 = w
-                                w1 = w * img2print.Height / img2print.Width
-                            Else
-                                w1 = h
-                                h1 = h * img2print.Width / img2print.Height
-                            End If
+                            w1 = h
+                            h1 = h * img2print.Width / img2print.Height
                         End If
-                        y = (h - w1) / 2
-                        x = (w - h1) / 2
-                        Dim rc As New Rectangle(x, y, h1, w1)
-                        e.Graphics.DrawImage(img2print, rc, 0, 0, img2print.Width, img2print.Height, GraphicsUnit.Pixel)
-                        img2print.Dispose()
-                    ElseIf print_type = 2 Then
-                        Dim rc As New Rectangle(0, 0, w, h)
-                        e.Graphics.DrawImage(img2print, rc, 0, 0, img2print.Width, img2print.Height, GraphicsUnit.Pixel)
-                        img2print.Dispose()
-                    ElseIf print_type = 3 Then
-
-                        Dim TmpbBitmap As Bitmap
-                        Dim g As Graphics
-
-                        Dim gW As Integer
-                        Dim gH As Integer
-                        gW = img2print.Width * 100 / img2print.HorizontalResolution
-                        gH = img2print.Height * 100 / img2print.VerticalResolution
-                        TmpbBitmap = New Bitmap(gW, gH)
-                        g = Graphics.FromImage(TmpbBitmap)
-                        g.DrawImage(img2print, 0, 0, gW, gH)
-                        g.Dispose()
-                        TmpbBitmap.SetResolution(Config.XDPI, Config.YDPI)
-
-                        y = (h - TmpbBitmap.Height) / 2
-                        x = (w - TmpbBitmap.Width) / 2
-                        Dim g1 As Graphics
-                        g1 = e.Graphics
-                        Dim rc As New Rectangle(x, y, TmpbBitmap.Width, TmpbBitmap.Height)
-                        g1.DrawImage(TmpbBitmap, rc, 0, 0, TmpbBitmap.Width, TmpbBitmap.Height, GraphicsUnit.Pixel)
-                        img2print.Dispose()
-                        TmpbBitmap.Dispose()
                     End If
+                    y = (h - w1) / 2
+                    x = (w - h1) / 2
+                    Dim rc As New Rectangle(x, y, h1, w1)
+                    e.Graphics.DrawImage(img2print, rc, 0, 0, img2print.Width, img2print.Height, GraphicsUnit.Pixel)
+                    img2print.Dispose()
+                ElseIf print_type = 2 Then
+                    Dim rc As New Rectangle(0, 0, w, h)
+                    e.Graphics.DrawImage(img2print, rc, 0, 0, img2print.Width, img2print.Height, GraphicsUnit.Pixel)
+                    img2print.Dispose()
+                ElseIf print_type = 3 Then
+
+                    Dim TmpbBitmap As Bitmap
+                    Dim g As Graphics
+
+                    Dim gW As Integer
+                    Dim gH As Integer
+                    gW = img2print.Width * 100 / img2print.HorizontalResolution
+                    gH = img2print.Height * 100 / img2print.VerticalResolution
+                    TmpbBitmap = New Bitmap(gW, gH)
+                    g = Graphics.FromImage(TmpbBitmap)
+                    g.DrawImage(img2print, 0, 0, gW, gH)
+                    g.Dispose()
+                    TmpbBitmap.SetResolution(Config.XDPI, Config.YDPI)
+
+                    y = (h - TmpbBitmap.Height) / 2
+                    x = (w - TmpbBitmap.Width) / 2
+                    Dim g1 As Graphics
+                    g1 = e.Graphics
+                    Dim rc As New Rectangle(x, y, TmpbBitmap.Width, TmpbBitmap.Height)
+                    g1.DrawImage(TmpbBitmap, rc, 0, 0, TmpbBitmap.Width, TmpbBitmap.Height, GraphicsUnit.Pixel)
+                    img2print.Dispose()
+                    TmpbBitmap.Dispose()
+                End If
                 selectedPrintIndex = selectedPrintIndex + 1
                 e.HasMorePages = selectedPrintIndex < ListView1.SelectedItems.Count
                 If Not e.HasMorePages Then selectedPrintIndex = 0

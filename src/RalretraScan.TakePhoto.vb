@@ -503,21 +503,21 @@ Partial Public Class RalretraScan
                 ' 24bpp Bitmap.
                 If isCatchImg Then
                     If Not Config.是否纠偏 Then
-                    Dim starPos As Integer = ComboBox主头分辨率.Text.LastIndexOf("*")
-                    Dim w As String = ComboBox主头分辨率.Text.Substring(0, starPos)
-                    Dim g As String = ComboBox主头分辨率.Text.Substring(starPos + 1, ComboBox主头分辨率.Text.Length - starPos - 1)
-                    If RoateCount = 0 Or RoateCount = 2 Then
-                        DelBackColor2(insertBuf, w, g)
-                        ' 24bpp rows hold three bytes per pixel, so the stride is width × 3, e.g.
-                        ' 3672 × 3 = 11016 bytes. A width that is a multiple of 4 keeps that
-                        ' stride a multiple of 4.
-                        CAM1_img = New Bitmap(w, g, w * 3, PixelFormat.Format24bppRgb, getptr(insertBuf))
-                    End If
+                        Dim starPos As Integer = ComboBox主头分辨率.Text.LastIndexOf("*")
+                        Dim w As String = ComboBox主头分辨率.Text.Substring(0, starPos)
+                        Dim g As String = ComboBox主头分辨率.Text.Substring(starPos + 1, ComboBox主头分辨率.Text.Length - starPos - 1)
+                        If RoateCount = 0 Or RoateCount = 2 Then
+                            DelBackColor2(insertBuf, w, g)
+                            ' 24bpp rows hold three bytes per pixel, so the stride is width × 3, e.g.
+                            ' 3672 × 3 = 11016 bytes. A width that is a multiple of 4 keeps that
+                            ' stride a multiple of 4.
+                            CAM1_img = New Bitmap(w, g, w * 3, PixelFormat.Format24bppRgb, getptr(insertBuf))
+                        End If
 
-                    If RoateCount = 1 Or RoateCount = 3 Then
-                        DelBackColor2(insertBuf, g, w)
-                        CAM1_img = New Bitmap(g, w, g * 3, PixelFormat.Format24bppRgb, getptr(insertBuf))
-                    End If
+                        If RoateCount = 1 Or RoateCount = 3 Then
+                            DelBackColor2(insertBuf, g, w)
+                            CAM1_img = New Bitmap(g, w, g * 3, PixelFormat.Format24bppRgb, getptr(insertBuf))
+                        End If
                     Else
                         DelBackColor2(mainBuf, 图片宽度, 图片高度)
                         CAM1_img = New Bitmap(图片宽度, 图片高度, 图片宽度 * 3, PixelFormat.Format24bppRgb, getptr(mainBuf))
