@@ -11,7 +11,7 @@
 
 extern char **environ;
 
-/* The program's SHELLEXECUTEINFO (src/Callwcfservice.vb), as marshalled on x86-64. */
+/* The program's SHELLEXECUTEINFO (src/FaceSDKAPI.vb), as marshalled on x86-64. */
 struct shellexecuteinfo {
     int cbSize, fMask;
     void *hwnd;
