@@ -280,7 +280,7 @@ Partial Public Class Scan
                 End If
             End If
 
-            If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & foldername & "\" & 当前日期, FileAttribute.Directory) = "" Then MkDir(TextBox文件目录.Text & foldername & "\" & 当前日期)
+            建日期文件夹(foldername)
             If bm_new IsNot Nothing Then
                 bm_new.SetResolution(myXDPI, myYDPI)  '必须要设置一下
             End If

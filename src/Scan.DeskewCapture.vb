@@ -198,7 +198,7 @@ Partial Public Class Scan
                                 End If
                             End If
                         End If
-                        If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & 纸张文件夹 & "\" & 当前日期, FileAttribute.Directory) = "" Then MkDir(TextBox文件目录.Text & 纸张文件夹 & "\" & 当前日期)
+                        建日期文件夹(纸张文件夹)
                         ' This sets only the DPI stored with the bitmap. Pixels are not resampled.
                         If image IsNot Nothing Then
                             image.SetResolution(cam1resolutionX, cam1resolutionY)

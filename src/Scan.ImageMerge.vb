@@ -341,7 +341,7 @@ Partial Public Class Scan
                 End If
             End If
         End If
-        If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & jdName & "\" & 当前日期, FileAttribute.Directory) = "" Then MkDir(TextBox文件目录.Text & jdName & "\" & 当前日期)
+        建日期文件夹(jdName)
         If mergeBmp IsNot Nothing Then
             mergeBmp.SetResolution(Config.XDPI, Config.YDPI)
         End If

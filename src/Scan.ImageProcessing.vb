@@ -385,7 +385,7 @@ Partial Public Class Scan
                 End If
             End If
         End If
-        If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & dirstr & "\" & 当前日期, vbDirectory) = "" Then MkDir(TextBox文件目录.Text & dirstr & "\" & 当前日期)
+        建日期文件夹(dirstr)
         If bm IsNot Nothing Then
             bm.SetResolution(Config.XDPI, Config.YDPI)
         End If

@@ -152,7 +152,7 @@ Partial Public Class Scan
                         End If
                     End If
                 End If
-                If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & dirName & "\" & 当前日期, vbDirectory) = "" Then MkDir(TextBox文件目录.Text & dirName & "\" & 当前日期)
+                建日期文件夹(dirName)
                 If bitmapMerge IsNot Nothing Then
                     ' Resolution is set here for every format. The PDF branch relies on this,
                     ' since it does not set it again.
@@ -392,7 +392,7 @@ Partial Public Class Scan
                         End If
                     End If
                 End If
-                If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & dirName & "\" & 当前日期, vbDirectory) = "" Then MkDir(TextBox文件目录.Text & dirName & "\" & 当前日期)
+                建日期文件夹(dirName)
                 If bitmapMerge IsNot Nothing Then
                     bitmapMerge.SetResolution(Config.XDPI, Config.YDPI)
                 End If
@@ -645,7 +645,7 @@ Partial Public Class Scan
                         End If
                     End If
                 End If
-                If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & dirName & "\" & 当前日期, vbDirectory) = "" Then MkDir(TextBox文件目录.Text & dirName & "\" & 当前日期)
+                建日期文件夹(dirName)
                 If bitmapMerge IsNot Nothing Then
                     bitmapMerge.SetResolution(Config.XDPI, Config.YDPI)
                 End If

@@ -4,6 +4,16 @@ Partial Public Class Scan
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
+    ''' With naming by date, makes the day's folder inside folder ("\name" below the save folder,
+    ''' or "" for the save folder itself) when it is missing.
+    ''' </summary>
+    Private Sub 建日期文件夹(ByVal folder As String)
+        If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & folder & "\" & 当前日期, FileAttribute.Directory) = "" Then
+            MkDir(TextBox文件目录.Text & folder & "\" & 当前日期)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Post-processes CAM1_img after a capture: direction check, watermark, naming, folder,
     ''' resolution, multi-page PDF, save, thumbnail and counter update. Merge or ID card mode skips
     ''' all of that. Every path disposes CAM1_img, so callers must not use it afterwards.
@@ -128,7 +138,7 @@ Partial Public Class Scan
                     End If
                 End If
             End If
-            If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & subDir & "\" & 当前日期, FileAttribute.Directory) = "" Then MkDir(TextBox文件目录.Text & subDir & "\" & 当前日期)
+            建日期文件夹(subDir)
 
             If CAM1_img IsNot Nothing Then
                 ' Only a camera 1600 pixels wide at resolution index 0 gets 166 dpi. Every other

@@ -398,7 +398,7 @@ Partial Public Class Scan
                 End If
             End If
         End If
-        If Config.命名方式 = 5 AndAlso Dir(TextBox文件目录.Text & firstDirForSec & "\" & 当前日期, FileAttribute.Directory) = "" Then MkDir(TextBox文件目录.Text & firstDirForSec & "\" & 当前日期)
+        建日期文件夹(firstDirForSec)
         ' 140 DPI is set here for multiPDFpPro and for the single-page PDF branch. The image
         ' formats below overwrite it with Config.XDPI and Config.YDPI just before saving.
         If newImg IsNot Nothing Then newImg.SetResolution(140, 140)
