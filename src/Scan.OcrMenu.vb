@@ -38,7 +38,7 @@ Partial Public Class Scan
             Dim space As Integer = 0
             ' An empty box means no gap. Text that is not an integer also gives no gap.
             If TextBox手动合并间隔.Text.Length > 0 Then
-                If Not Integer.TryParse(TextBox手动合并间隔.Text, space) Then space = 0
+                Integer.TryParse(TextBox手动合并间隔.Text, space)
             End If
             手动合并图片垂直(pdfPathList.Count, pdfPathList, space, oddnum)
         Else
