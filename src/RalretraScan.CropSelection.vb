@@ -311,8 +311,12 @@ Partial Public Class RalretraScan
                 doc.LoadFromFile(path)
                 '设置密钥长度
                 doc.Security.KeySize = PdfEncryptionKeySize.Key256Bit
-                '所有者密码
-                doc.Security.OwnerPassword = "e-iceblue"
+                '所有者密码: random and kept nowhere, so no one can lift the restrictions
+                Dim ownerKey(15) As Byte
+                Using rng As New System.Security.Cryptography.RNGCryptoServiceProvider
+                    rng.GetBytes(ownerKey)
+                End Using
+                doc.Security.OwnerPassword = Convert.ToBase64String(ownerKey)
                 '加密文档
                 doc.Security.UserPassword = InputPassword.PasswordStr
                 ' Print and copy are the only permissions granted to a user who opens the file

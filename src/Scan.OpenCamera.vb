@@ -720,7 +720,12 @@ Partial Public Class Scan
                 If path IsNot Nothing Then
                     doc.LoadFromFile(path)
                     doc.Security.KeySize = PdfEncryptionKeySize.Key256Bit
-                    doc.Security.OwnerPassword = "e-iceblue"
+                    ' A random owner password, kept nowhere, so no one can lift the restrictions.
+                    Dim ownerKey(15) As Byte
+                    Using rng As New System.Security.Cryptography.RNGCryptoServiceProvider
+                        rng.GetBytes(ownerKey)
+                    End Using
+                    doc.Security.OwnerPassword = Convert.ToBase64String(ownerKey)
                     doc.Security.UserPassword = InputPassword.PasswordStr
                     ' A reader opening the file with the user password is allowed only to print and
                     ' copy content.

@@ -273,6 +273,8 @@ Public Class DocumentTests
         Assert.Equal("InputPassword", shown(0))
         Assert.ThrowsAny(Of Exception)(Sub() Pages(pdf(0)))
         Assert.ThrowsAny(Of Exception)(Sub() Pages(pdf(0), "wrong"))
+        ' No password built into the program opens it either.
+        Assert.ThrowsAny(Of Exception)(Sub() Pages(pdf(0), "e-iceblue"))
         Assert.Equal(1, Pages(pdf(0), "s3cret"))
     End Sub
 
