@@ -630,10 +630,9 @@ Partial Public Class Scan
                                 CAM1_img = 帧位图(insertBuf, CInt(st2), CInt(st1))
                             End If
                         End If
-                    ElseIf myMainCam.maxWidth = 2592 Then
-                        ' For a 2592-wide main camera in colour mode, only 2000*1600 and 2592*1944
-                        ' with deskewing off read from insertBuf. The grey and black-and-white
-                        ' paths use a different list for this camera, gated by the is500to flags.
+                    ElseIf myMainCam.maxWidth = 1600 Then
+                        ' For a 1600-wide main camera, as in the grey and black-and-white paths,
+                        ' only 2000*1600 and 2592*1944 with deskewing off read from insertBuf.
                         If Not ((ComboBox主头分辨率.Text = "2000*1600" And Config.是否纠偏 = False) OrElse ComboBox主头分辨率.Text = "2592*1944" And Config.是否纠偏 = False) Then
                             DelBackColor2(mainBuf, 图片宽度, 图片高度)
                             CAM1_img = 帧位图(mainBuf, 图片宽度, 图片高度)
@@ -688,9 +687,8 @@ Partial Public Class Scan
                             End If
                         End If
                     Else
-                        ' This is reached for any maxWidth not matched above. Only a 1600-wide
-                        ' camera with deskewing off and the first combo entry selected reads
-                        ' insertBuf at the fixed 2000*1600 size. Everything else uses mainBuf.
+                        ' This is reached for any maxWidth not matched above, which uses mainBuf.
+                        ' A 1600-wide camera is handled above, so its test here never holds.
                         If (myMainCam.maxWidth = 1600 And Config.是否纠偏 = False) Then
                             If ComboBox主头分辨率.SelectedIndex <> 0 Then
                                 DelBackColor2(mainBuf, 图片宽度, 图片高度)
