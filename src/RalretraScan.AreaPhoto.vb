@@ -613,9 +613,9 @@ Partial Public Class RalretraScan
             TextBoxYDPI.Text = v_dpi
             Config.YDPI = v_dpi
         Else
-            ' A typed DPI must be 2 or 3 characters long and between 11 and 800. Anything else
+            ' A typed DPI must be a number of 2 or 3 characters, from 11 to 800. Anything else
             ' puts the stored value back in the box.
-            If TextBoxXDPI.TextLength = 3 Or TextBoxXDPI.TextLength = 2 Then
+            If (TextBoxXDPI.TextLength = 3 Or TextBoxXDPI.TextLength = 2) AndAlso IsNumeric(TextBoxXDPI.Text) Then
                 Dim value As Integer
                 value = TextBoxXDPI.Text
                 If value > 10 And value < 801 Then
@@ -627,7 +627,7 @@ Partial Public Class RalretraScan
                 TextBoxXDPI.Text = Config.XDPI
             End If
 
-            If TextBoxYDPI.TextLength = 3 Or TextBoxYDPI.TextLength = 2 Then
+            If (TextBoxYDPI.TextLength = 3 Or TextBoxYDPI.TextLength = 2) AndAlso IsNumeric(TextBoxYDPI.Text) Then
                 Dim value As Integer
                 value = TextBoxYDPI.Text
                 If value > 10 And value < 801 Then

@@ -123,9 +123,9 @@ Partial Public Class RalretraScan
             MkDir(Me.TextBox文件目录.Text)
         End If
 
-        ' Only 2- or 3-character DPI text within 11 to 800 is accepted. Anything else restores the
-        ' stored value in the box.
-        If Me.TextBoxXDPI.TextLength = 3 Or Me.TextBoxXDPI.TextLength = 2 Then
+        ' Only 2- or 3-character numeric DPI text within 11 to 800 is accepted. Anything else
+        ' restores the stored value in the box.
+        If (Me.TextBoxXDPI.TextLength = 3 Or Me.TextBoxXDPI.TextLength = 2) AndAlso IsNumeric(Me.TextBoxXDPI.Text) Then
             Dim tmpxdpi As Integer = Me.TextBoxXDPI.Text
             If ((tmpxdpi > 10) And (tmpxdpi < 801)) Then
                 Config.XDPI = tmpxdpi
@@ -136,7 +136,7 @@ Partial Public Class RalretraScan
             Me.TextBoxXDPI.Text = Config.XDPI
         End If
 
-        If Me.TextBoxYDPI.TextLength = 3 Or Me.TextBoxYDPI.TextLength = 2 Then
+        If (Me.TextBoxYDPI.TextLength = 3 Or Me.TextBoxYDPI.TextLength = 2) AndAlso IsNumeric(Me.TextBoxYDPI.Text) Then
             Dim tmpydpi As Integer = Me.TextBoxYDPI.Text
             If ((tmpydpi > 10) And (tmpydpi < 801)) Then
                 Config.YDPI = tmpydpi
@@ -269,7 +269,7 @@ Partial Public Class RalretraScan
             End If
         ElseIf (type = 16) Then
             '拍照''
-            If TextBoxXDPI.TextLength = 3 Or TextBoxXDPI.TextLength = 2 Then
+            If (TextBoxXDPI.TextLength = 3 Or TextBoxXDPI.TextLength = 2) AndAlso IsNumeric(TextBoxXDPI.Text) Then
                 Dim tmpxdpi As Integer = TextBoxXDPI.Text
                 If ((tmpxdpi > 10) And (tmpxdpi < 801)) Then
                     Config.XDPI = tmpxdpi
@@ -280,7 +280,7 @@ Partial Public Class RalretraScan
                 TextBoxXDPI.Text = Config.XDPI
             End If
 
-            If TextBoxYDPI.TextLength = 3 Or TextBoxYDPI.TextLength = 2 Then
+            If (TextBoxYDPI.TextLength = 3 Or TextBoxYDPI.TextLength = 2) AndAlso IsNumeric(TextBoxYDPI.Text) Then
                 Dim tmpydpi As Integer = TextBoxYDPI.Text
                 If ((tmpydpi > 10) And (tmpydpi < 801)) Then
                     Config.YDPI = tmpydpi
