@@ -576,9 +576,8 @@ Partial Public Class Scan
         Dim hbwidth As Integer = 5
         ' Each recorded edge takes three entries (limit, row or column index, side 0 top, 1 left,
         ' 2 bottom, 3 right). Every row and column gets one record per side, so 6 * (Width +
-        ' Height) entries are written. With 48001 slots, Width + Height must not exceed 8000 or
-        ' the write throws IndexOutOfRangeException.
-        Dim hb(48000) As Integer
+        ' Height) entries are written.
+        Dim hb(6 * (Width + Height)) As Integer
         Dim hb_NUM As Integer
         hb_NUM = 0
 
