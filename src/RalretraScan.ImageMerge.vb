@@ -325,7 +325,11 @@ Partial Public Class RalretraScan
     End Sub
     Sub 纸张检测()
 
-        Me.BeginInvoke(New EventHandler(AddressOf 数据复制), Nothing)
+        ' 数据复制 never returns, so it runs on a background thread of its own, which ends
+        ' with the program, and not on the UI thread.
+        Dim detectThread As New System.Threading.Thread(Sub() 数据复制(Nothing, Nothing))
+        detectThread.IsBackground = True
+        detectThread.Start()
 
     End Sub
 

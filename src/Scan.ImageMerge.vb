@@ -454,8 +454,11 @@ Partial Public Class Scan
     End Sub
 
     Public Sub 纸张检测()
-        ' BeginInvoke queues the call on the UI thread without waiting.
-        Me.BeginInvoke(New EventHandler(AddressOf 数据复制), Nothing)
+        ' 数据复制 waits in 5 s steps without end, so it runs on a background thread of its own,
+        ' which ends with the program, and not on the UI thread.
+        Dim detectThread As New Thread(Sub() 数据复制(Nothing, Nothing))
+        detectThread.IsBackground = True
+        detectThread.Start()
     End Sub
 
     Private Sub 重命名ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 重命名ToolStripMenuItem.Click
