@@ -192,7 +192,8 @@ Partial Public Class RalretraScan
                 End If
             ElseIf Config.命名方式 = 4 Then
                 ' While the smart-shoot or timed-shot window is open, no dialog is shown, and the
-                ' last FileNameStr entered is reused.
+                ' last FileNameStr entered is reused, with the time added so each shot keeps its
+                ' file.
                 If (WiseShoot.Visible = False And TimingShot.Visible = False) Then
                     InputFileName.ShowDialog()
                 End If
@@ -200,6 +201,8 @@ Partial Public Class RalretraScan
                 filename = InputFileName.FileNameStr
                 If filename = "" Then
                     filename = Format(Now, "yyyyMMddHHmmssff")
+                ElseIf WiseShoot.Visible Or TimingShot.Visible Then
+                    filename = filename & "_" & Format(Now, "yyyyMMddHHmmssff")
                 End If
             ElseIf Config.命名方式 = 5 Then
                 Dim bases As String

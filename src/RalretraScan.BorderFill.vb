@@ -293,13 +293,15 @@ Partial Public Class RalretraScan
             End If
         ElseIf Config.命名方式 = 4 Then
             ' While WiseShoot or TimingShot is visible, the dialog is skipped and the last entered
-            ' name is reused.
+            ' name is reused, with the time added so each shot keeps its file.
             If Not WiseShoot.Visible And Not TimingShot.Visible Then
                 InputFileName.ShowDialog()
             End If
             mydir = InputFileName.FileNameStr
             If mydir = "" Then
                 mydir = Format(Now, "yyyyMMddHHmmssff")
+            ElseIf WiseShoot.Visible Or TimingShot.Visible Then
+                mydir = mydir & "_" & Format(Now, "yyyyMMddHHmmssff")
             End If
         ElseIf Config.命名方式 = 5 Then
             Dim mdir As String = TextBox文件目录.Text & "\" & "" & 当前日期

@@ -173,13 +173,16 @@ Partial Public Class RalretraScan
                             End If
                         ElseIf Config.命名方式 = 4 Then
                             ' During WiseShoot or TimingShot the dialog is skipped and the last
-                            ' FileNameStr is used again.
+                            ' FileNameStr is used again, with the time added so each shot keeps
+                            ' its file.
                             If WiseShoot.Visible = False And TimingShot.Visible = False Then
                                 InputFileName.ShowDialog()
                             End If
                             fname = InputFileName.FileNameStr
                             If fname = "" Then
                                 fname = Format(Now, "yyyyMMddHHmmssff")
+                            ElseIf WiseShoot.Visible Or TimingShot.Visible Then
+                                fname = fname & "_" & Format(Now, "yyyyMMddHHmmssff")
                             End If
                         ElseIf Config.命名方式 = 5 Then
                             Dim dirPath As String = TextBox文件目录.Text & "\" & 当前日期

@@ -176,13 +176,15 @@ Partial Public Class RalretraScan
             End If
         ElseIf Config.命名方式 = 4 Then
             ' While WiseShoot or TimingShot is visible, no dialog opens and the last entered
-            ' FileNameStr is reused.
+            ' FileNameStr is reused, with the time added so each shot keeps its file.
             If Not WiseShoot.Visible And Not TimingShot.Visible Then
                 InputFileName.ShowDialog()
             End If
             tmpName = InputFileName.FileNameStr
             If tmpName = "" Then
                 tmpName = Format(Now, "yyyyMMddHHmmssff")
+            ElseIf WiseShoot.Visible Or TimingShot.Visible Then
+                tmpName = tmpName & "_" & Format(Now, "yyyyMMddHHmmssff")
             End If
         ElseIf Config.命名方式 = 5 Then
             Dim preDir As String = TextBox文件目录.Text + "\" + 当前日期

@@ -77,13 +77,15 @@ Partial Public Class RalretraScan
                 End If
             ElseIf Config.命名方式 = 4 Then
                 ' The dialog is shown only for manual shots. During smart or timed shooting the
-                ' last FileNameStr is reused, so those names repeat unless the dialog clears it.
+                ' last FileNameStr is reused, with the time added so each shot keeps its file.
                 If WiseShoot.Visible = False And TimingShot.Visible = False Then
                     InputFileName.ShowDialog()
                 End If
                 s_title = InputFileName.FileNameStr
                 If s_title = "" Then
                     s_title = Format(Now, "yyyyMMddHHmmssff")
+                ElseIf WiseShoot.Visible Or TimingShot.Visible Then
+                    s_title = s_title & "_" & Format(Now, "yyyyMMddHHmmssff")
                 End If
             ElseIf Config.命名方式 = 5 Then
 

@@ -196,7 +196,7 @@ Partial Public Class Scan
                 End If
             ElseIf Config.命名方式 = 4 Then
                 ' During smart or timed shooting the dialog is not shown, so the previous
-                ' FileNameStr is reused.
+                ' FileNameStr is reused, with the time added so each shot keeps its file.
                 If Not WiseShoot.Visible And Not TimingShot.Visible Then
 
                 InputFileName.ShowDialog()
@@ -205,6 +205,8 @@ Partial Public Class Scan
                 filename = InputFileName.FileNameStr
                 If filename = "" Then
                     filename = Format(Now, "yyyyMMddHHmmssff")
+                ElseIf WiseShoot.Visible Or TimingShot.Visible Then
+                    filename = filename & "_" & Format(Now, "yyyyMMddHHmmssff")
                 End If
 
             ElseIf Config.命名方式 = 5 Then

@@ -135,13 +135,16 @@ Partial Public Class Scan
                             End If
                         ElseIf Config.命名方式 = 4 Then '输入框
                             ' While WiseShoot or TimingShot is showing, no dialog opens and the
-                            ' last FileNameStr is reused.
+                            ' last FileNameStr is reused, with the time added so each shot keeps
+                            ' its file.
                             If (My.Forms.WiseShoot.Visible = False And My.Forms.TimingShot.Visible = False) Then
                                 InputFileName.ShowDialog()
                             End If
                             文件夹 = InputFileName.FileNameStr
                             If 文件夹 = "" Then
                                 文件夹 = Format(Now(), "yyyyMMddHHmmssff")
+                            ElseIf WiseShoot.Visible Or TimingShot.Visible Then
+                                文件夹 = 文件夹 & "_" & Format(Now(), "yyyyMMddHHmmssff")
                             End If
                         ElseIf Config.命名方式 = 5 Then '按照日期 
 

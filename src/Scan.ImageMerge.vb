@@ -275,13 +275,15 @@ Partial Public Class Scan
             End If
         ElseIf Config.命名方式 = 4 Then
             ' During WiseShoot or TimingShot no dialog is shown, so the last entered FileNameStr
-            ' is reused.
+            ' is reused, with the time added so each shot keeps its file.
             If Not WiseShoot.Visible And Not TimingShot.Visible Then
                 InputFileName.ShowDialog()
             End If
             imgName = InputFileName.FileNameStr
             If imgName = "" Then
                 imgName = Format(Now, "yyyyMMddHHmmssff")
+            ElseIf WiseShoot.Visible Or TimingShot.Visible Then
+                imgName = imgName & "_" & Format(Now, "yyyyMMddHHmmssff")
             End If
         ElseIf Config.命名方式 = 5 Then
             Dim tmpfilepath As String

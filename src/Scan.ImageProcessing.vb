@@ -322,13 +322,15 @@ Partial Public Class Scan
             End If
         ElseIf Config.命名方式 = 4 Then
             ' While WiseShoot or TimingShot is visible, no dialog is shown and the last name in
-            ' InputFileName is reused.
+            ' InputFileName is reused, with the time added so each shot keeps its file.
             If (WiseShoot.Visible = False And TimingShot.Visible = False) Then
                 InputFileName.ShowDialog()
             End If
             Fname = InputFileName.FileNameStr
             If Fname = "" Then
                 Fname = Format(Now(), "yyyyMMddHHmmssff")
+            ElseIf WiseShoot.Visible Or TimingShot.Visible Then
+                Fname = Fname & "_" & Format(Now(), "yyyyMMddHHmmssff")
             End If
         ElseIf Config.命名方式 = 5 Then
             ' MkDir creates only the last level, so the directory in TextBox文件目录 must already

@@ -72,13 +72,16 @@ Partial Public Class Scan
 
             ElseIf Config.命名方式 = 4 Then
                 ' The dialog is not shown while WiseShoot or TimingShot is visible. The name
-                ' already held in InputFileName.FileNameStr is then reused.
+                ' already held in InputFileName.FileNameStr is then reused, with the time added so
+                ' each shot keeps its file.
                 If Not WiseShoot.Visible And Not TimingShot.Visible Then
                     InputFileName.ShowDialog()
                 End If
                 FileName = InputFileName.FileNameStr
                 If FileName = "" Then
                     FileName = Format(Now, "yyyyMMddHHmmssff")
+                ElseIf WiseShoot.Visible Or TimingShot.Visible Then
+                    FileName = FileName & "_" & Format(Now, "yyyyMMddHHmmssff")
                 End If
             ElseIf Config.命名方式 = 5 Then
                 Dim dirs As String

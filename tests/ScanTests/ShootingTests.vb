@@ -101,6 +101,9 @@ Public Class ShootingTests
         Try
             OnUi(Sub()
                      Main.ComboBox文件类型.SelectedIndex = 1
+                     ' The typed name, which is not asked for again while shooting.
+                     Main.RadioButton4.Checked = True
+                     Scan.My.MyProject.Forms.InputFileName.FileNameStr = "page"
                      Main.Button定时连拍.PerformClick()
                      Dim form = Scan.My.MyProject.Forms.TimingShot
                      form.NumericUpDown间隔.Value = 1
@@ -111,8 +114,14 @@ Public Class ShootingTests
             Threading.Thread.Sleep(2000)
             Assert.Equal(before + 2, Saved())
             Assert.Equal("2", OnUi(Function() Scan.My.MyProject.Forms.TimingShot.Label4.Text))
+            ' Each shot keeps a file of its own.
+            Dim files = OnUi(Function() Main.ListView1.Items.Cast(Of ListViewItem).Skip(before).Select(Function(i) i.Name).ToArray())
+            Assert.Equal(2, files.Distinct().Count(Function(f) File.Exists(f) And Path.GetFileName(f.Replace("\", "/")).StartsWith("page_")))
         Finally
-            OnUi(Sub() Scan.My.MyProject.Forms.TimingShot.Close())
+            OnUi(Sub()
+                     Scan.My.MyProject.Forms.TimingShot.Close()
+                     Main.RadioButton2.Checked = True
+                 End Sub)
         End Try
         Assert.True(OnUi(Function() Main.Button主头拍照.Enabled), "controls not given back")
     End Sub
